@@ -7,8 +7,6 @@ Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
 #Region "変数"
-    Private Const WM_SETTEXT As Integer = &HC
-    Private ConfigFileName As String
 #End Region
 
 #Region "コントロール"
@@ -65,7 +63,7 @@ Partial Public Class MainForm
             SmartphoneTab1.AddTab(2, "設定", Nothing, pnl_Config)
 
             '機種によってタブを消す
-            If CheckWinCEPlatform() <> Platform.Smartphone Then
+            If GetPlatform() <> Platform.Smartphone Then
                 pnl_MyWillcom.SuspendLayout()
                 mnu_MyWillcom.Enabled = False
 

@@ -159,7 +159,7 @@ Partial Public Class MainForm
         ' WM_SETTEXT is &HC, so this sets the font height to 12. Changing that constant also
         ' changes the chart text size.
         objMsgFont.Height = WM_SETTEXT
-        Dim gf As Font = font.FromLogFont(objMsgFont)
+        Dim gf As Font = New Font(objMsgFont.FaceName, objMsgFont.Height, GraphicsUnit.Pixel)
 
         Dim intSiz2Pen As New Pen(intStringColor, 1)
         Dim intSiz3Pen As New Pen(intStringColor, 2)

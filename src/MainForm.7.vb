@@ -5,17 +5,6 @@ Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' dwFlags 0 presses a key and 2 releases it. The handlers below send Tab this way to move
-    ''' focus.
-    ''' </summary>
-    Private Declare Sub keybd_event Lib "CoreDll.dll" ( _
-                       ByVal bVk As Byte, _
-                       ByVal bScan As Byte, _
-                       ByVal dwFlags As Long, _
-                       ByVal dwExtraInfo As Long)
-
-
-    ''' <summary>
     ''' Appends mes to a file in the assembly directory, encoded as Shift-JIS. ExistsCheck skips
     ''' writing when the file is absent. ExistsDelete removes an existing file so the text starts a
     ''' fresh one. Errors are shown in a message box and not rethrown.

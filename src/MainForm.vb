@@ -114,7 +114,6 @@ Partial Public Class MainForm
     'パケット料金のアラートを出す時の回数を計算する為の変数
     '----------------------
     'Config.xmlファイル名称
-    Private ConfigFileName As String
     '----------------------
     'アプリケーションを閉じるときに
     'xmlファイルにアクセスしないフラグ
