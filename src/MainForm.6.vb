@@ -418,9 +418,9 @@ Partial Public Class MainForm
             Dim Files() As String
             Files = System.IO.Directory.GetFiles(Path)
             For Each File As String In Files
-                ' Full paths are compared exactly, so the kept names must match Path plus the
-                ' yyyyMM name built here.
-                If File <> Path & Format(Now.AddMonths(0), "yyyyMM") & ".dat" And File <> Path & Format(Now.AddMonths(-1), "yyyyMM") & ".dat" And File <> Path & Format(Now.AddMonths(-2), "yyyyMM") & ".dat" Then
+                ' File names are compared, not full paths, since the folder part that GetFiles
+                ' returns need not be written as Path is.
+                If IO.Path.GetFileName(File) <> Format(Now.AddMonths(0), "yyyyMM") & ".dat" And IO.Path.GetFileName(File) <> Format(Now.AddMonths(-1), "yyyyMM") & ".dat" And IO.Path.GetFileName(File) <> Format(Now.AddMonths(-2), "yyyyMM") & ".dat" Then
                     System.IO.File.Delete(File)
                 End If
             Next File
@@ -509,6 +509,8 @@ Partial Public Class MainForm
     Private Sub mnu_End_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_End.Click
 
         If MessageBox.Show("常駐を終了します。よろしいですか？", "終了確認", MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1) = DialogResult.OK Then
+            ' Application.Exit raises Closing, which MainForm_Closing would cancel.
+            RemoveHandler Me.Closing, AddressOf MainForm_Closing
             Application.Exit()
         End If
 
