@@ -90,6 +90,10 @@ Public Module App
         Return target.GetType().GetField(name, Flags).GetValue(target)
     End Function
 
+    Public Function Tabs(ByVal form As MainForm) As network.SmartphoneTab
+        Return CType(Member(form, "SmartphoneTab1"), network.SmartphoneTab)
+    End Function
+
     Public Sub SetMember(ByVal target As Object, ByVal name As String, ByVal value As Object)
         target.GetType().GetField(name, Flags).SetValue(target, value)
     End Sub

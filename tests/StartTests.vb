@@ -46,7 +46,7 @@ Public Class StartTests
         OnUi(Sub()
                  boxes = New Boxes(DialogResult.Cancel, DialogResult.OK)
                  boxes.OtherForm = Sub(f)
-                                       If TypeOf f Is MainForm AndAlso Not CType(Member(f, "Timer1"), Timer).Enabled AndAlso states.Count = boxes.Texts.Count Then
+                                       If TypeOf f Is MainForm AndAlso Not CType(Member(f, "Timer1"), Timer).Enabled AndAlso states.Count = boxes.Texts.Count AndAlso states.Count < 2 Then
                                            states.Add(Iconic("パケ☆すた"))
                                            Click(f, "mnu_End")
                                        End If
