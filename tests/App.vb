@@ -80,7 +80,6 @@ Public Module App
     Public Function OpenMainForm() As MainForm
         Dim form As New MainForm(False)
         form.Show()
-        Application.DoEvents()
         Return form
     End Function
 
@@ -107,12 +106,20 @@ Public Module App
         Return CType(Member(form, name), uc_TextBox).TextValue
     End Function
 
-    ''' <summary>True when the window manager holds the window of this title as iconic (minimized).</summary>
+    ''' <summary>
+    ''' True once the window manager holds the window of this title as iconic (minimized); waits
+    ''' a second at most, letting the UI thread run.
+    ''' </summary>
     Public Function Iconic(ByVal title As String) As Boolean
-        Dim xprop As Process = Process.Start(New ProcessStartInfo("xprop", "-name " & title & " WM_STATE") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Dim output As String = xprop.StandardOutput.ReadToEnd()
-        xprop.WaitForExit()
-        Return output.Contains("Iconic")
+        For tries As Integer = 1 To 10
+            Dim xprop As Process = Process.Start(New ProcessStartInfo("xprop", "-name " & title & " WM_STATE") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim output As String = xprop.StandardOutput.ReadToEnd()
+            xprop.WaitForExit()
+            If output.Contains("Iconic") Then Return True
+            Application.DoEvents()
+            Thread.Sleep(100)
+        Next
+        Return False
     End Function
 
     Public Function Click(ByVal form As Form, ByVal menuItem As String) As MenuItem

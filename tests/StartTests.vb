@@ -67,6 +67,7 @@ Public Class StartTests
                  Using boxes As New Boxes()
                      Dim form As MainForm = OpenMainForm()
                      CType(Member(form, "Timer1"), Timer).Enabled = False
+                     Application.DoEvents()
                      Assert.False(Iconic("パケ☆すた"))
                      Click(form, "mnu_Close")
                      Assert.False(form.IsDisposed)
