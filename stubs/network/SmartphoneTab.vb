@@ -72,6 +72,11 @@ Namespace network
             Next
         End Sub
 
+        ''' <summary>Left and Right reach the form's KeyDown, which moves between the tabs.</summary>
+        Protected Overrides Function IsInputKey(ByVal keyData As Keys) As Boolean
+            Return keyData = Keys.Left OrElse keyData = Keys.Right OrElse MyBase.IsInputKey(keyData)
+        End Function
+
         Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
             MyBase.OnMouseDown(e)
             For i As Integer = 0 To panels.Count - 1
