@@ -76,12 +76,20 @@ Public Module App
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
-    ''' <summary>A MainForm as Main opens it on a later launch, loaded.</summary>
-    Public Function OpenMainForm() As MainForm
-        Dim form As New MainForm(False)
-        form.Show()
-        Return form
-    End Function
+    ''' <summary>
+    ''' Opens a MainForm as a later launch does, runs the check on it while its message boxes are
+    ''' answered as given, and closes it.
+    ''' </summary>
+    Public Sub WithMainForm(ByVal check As Action(Of MainForm, Boxes), ByVal ParamArray answers() As DialogResult)
+        OnUi(Sub()
+                 Using boxes As New Boxes(answers)
+                     Dim form As New MainForm(False)
+                     form.Show()
+                     check(form, boxes)
+                     form.Dispose()
+                 End Using
+             End Sub)
+    End Sub
 
     Public Function Member(ByVal target As Object, ByVal name As String) As Object
         Dim p As PropertyInfo = target.GetType().GetProperty(name, Flags)

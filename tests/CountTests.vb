@@ -41,14 +41,10 @@ Public Class CountTests
         ' machine has none.
         Install(Sub(c) c.Interface_Check = secondInterface)
         Connection(connected)
-        OnUi(Sub()
-                 Using boxes As New Boxes()
-                     Dim form As MainForm = OpenMainForm()
-                     Invoke(form, "Timer2_Tick", form, EventArgs.Empty)
-                     Assert.Empty(boxes.Texts)
-                     form.Dispose()
-                 End Using
-             End Sub)
+        WithMainForm(Sub(form, boxes)
+                         Invoke(form, "Timer2_Tick", form, EventArgs.Empty)
+                         Assert.Empty(boxes.Texts)
+                     End Sub)
         Assert.Equal(counted, File.Exists(DataFile(0)))
     End Sub
 
@@ -57,24 +53,20 @@ Public Class CountTests
         Install(Sub(c) c.Use_Registry = True)
         Dim before As network.IPInterfaceStatistics = Loopback()
         Dim after As network.IPInterfaceStatistics = Nothing
-        OnUi(Sub()
-                 Using boxes As New Boxes()
-                     Dim form As MainForm = OpenMainForm()
-                     SetMember(form, "ReceiveData", before.BytesReceived)
-                     SetMember(form, "SentData", before.BytesSent)
-                     Traffic()
-                     after = Loopback()
-                     Count(form, after)
-                     Dim moved As Long = after.BytesReceived - before.BytesReceived + after.BytesSent - before.BytesSent
-                     Assert.InRange(moved, 120000, 200000)
-                     Assert.Equal(CStr(moved \ 128), Shown(form, "txt_PacketToday"))
-                     Assert.Equal(FormatNumber(moved \ 1024, 0), Shown(form, "txt_ByteToday"))
-                     ' W:従量制: 0.1 yen a packet.
-                     Assert.Equal(CStr(moved \ 128 \ 10), Shown(form, "txt_MoneyToday"))
-                     Assert.Empty(boxes.Texts)
-                     form.Dispose()
-                 End Using
-             End Sub)
+        WithMainForm(Sub(form, boxes)
+                         SetMember(form, "ReceiveData", before.BytesReceived)
+                         SetMember(form, "SentData", before.BytesSent)
+                         Traffic()
+                         after = Loopback()
+                         Count(form, after)
+                         Dim moved As Long = after.BytesReceived - before.BytesReceived + after.BytesSent - before.BytesSent
+                         Assert.InRange(moved, 120000, 200000)
+                         Assert.Equal(CStr(moved \ 128), Shown(form, "txt_PacketToday"))
+                         Assert.Equal(FormatNumber(moved \ 1024, 0), Shown(form, "txt_ByteToday"))
+                         ' W:従量制: 0.1 yen a packet.
+                         Assert.Equal(CStr(moved \ 128 \ 10), Shown(form, "txt_MoneyToday"))
+                         Assert.Empty(boxes.Texts)
+                     End Sub)
         Dim received As Long = after.BytesReceived - before.BytesReceived
         Dim sent As Long = after.BytesSent - before.BytesSent
         Assert.Equal(Now.Day & "," & received & "," & sent & ",0", File.ReadAllLines(DataFile(0)).Single())
@@ -95,29 +87,25 @@ Public Class CountTests
         Install()
         If Now.Day > 1 Then WriteMonth(0, "1,2048,0,0")
         Dim reading As network.IPInterfaceStatistics = Loopback()
-        OnUi(Sub()
-                 Using boxes As New Boxes()
-                     Dim form As MainForm = OpenMainForm()
-                     ' The counters restarted: the whole reading is new traffic.
-                     SetMember(form, "ReceiveData", reading.BytesReceived + 1)
-                     SetMember(form, "SentData", reading.BytesSent + 1)
-                     SetMember(form, "ReceiveDataSum", 1000L)
-                     Count(form, reading)
-                     Assert.Equal(1000 + reading.BytesReceived, Member(form, "ReceiveDataSum"))
-                     Assert.Equal(reading.BytesSent, Member(form, "SentDataSum"))
-                     ' A new day: today's sums start again, and the month is summed anew.
-                     SetMember(form, "Today", "0")
-                     SetMember(form, "ReceiveData", reading.BytesReceived - 256)
-                     SetMember(form, "SentData", reading.BytesSent)
-                     Count(form, reading)
-                     Assert.Equal(256L, Member(form, "ReceiveDataSum"))
-                     Assert.Equal(0L, Member(form, "SentDataSum"))
-                     Assert.Equal(Now.Day.ToString, Member(form, "Today"))
-                     If Now.Day > 1 Then Assert.Equal("2", Shown(form, "txt_ByteMonth1"))
-                     Assert.Empty(boxes.Texts)
-                     form.Dispose()
-                 End Using
-             End Sub)
+        WithMainForm(Sub(form, boxes)
+                         ' The counters restarted: the whole reading is new traffic.
+                         SetMember(form, "ReceiveData", reading.BytesReceived + 1)
+                         SetMember(form, "SentData", reading.BytesSent + 1)
+                         SetMember(form, "ReceiveDataSum", 1000L)
+                         Count(form, reading)
+                         Assert.Equal(1000 + reading.BytesReceived, Member(form, "ReceiveDataSum"))
+                         Assert.Equal(reading.BytesSent, Member(form, "SentDataSum"))
+                         ' A new day: today's sums start again, and the month is summed anew.
+                         SetMember(form, "Today", "0")
+                         SetMember(form, "ReceiveData", reading.BytesReceived - 256)
+                         SetMember(form, "SentData", reading.BytesSent)
+                         Count(form, reading)
+                         Assert.Equal(256L, Member(form, "ReceiveDataSum"))
+                         Assert.Equal(0L, Member(form, "SentDataSum"))
+                         Assert.Equal(Now.Day.ToString, Member(form, "Today"))
+                         If Now.Day > 1 Then Assert.Equal("2", Shown(form, "txt_ByteMonth1"))
+                         Assert.Empty(boxes.Texts)
+                     End Sub)
     End Sub
 
     <Fact>
@@ -129,22 +117,18 @@ Public Class CountTests
                 End Sub)
         Dim reading As network.IPInterfaceStatistics = Loopback()
         Dim shown As New List(Of Integer)
-        OnUi(Sub()
-                 Using boxes As New Boxes()
-                     Dim form As MainForm = OpenMainForm()
-                     SetMember(form, "ReceiveData", reading.BytesReceived)
-                     SetMember(form, "SentData", reading.BytesSent)
-                     For Each packets As Long In {900, 1600, 1900, 2000}
-                         SetMember(form, "ReceiveDataSum", packets * 128)
-                         SetMember(form, "SentDataSum", 0L)
-                         Count(form, reading)
-                         shown.Add(boxes.Texts.Count)
-                     Next
-                     Assert.Equal(Color.Red, CType(Member(form, "txt_PacketToday"), uc_TextBox).lbl.ForeColor)
-                     Assert.Equal("パケット量が設定値を超えています。" & vbCrLf & "ご注意ください。", boxes.Texts.Last())
-                     form.Dispose()
-                 End Using
-             End Sub)
+        WithMainForm(Sub(form, boxes)
+                         SetMember(form, "ReceiveData", reading.BytesReceived)
+                         SetMember(form, "SentData", reading.BytesSent)
+                         For Each packets As Long In {900, 1600, 1900, 2000}
+                             SetMember(form, "ReceiveDataSum", packets * 128)
+                             SetMember(form, "SentDataSum", 0L)
+                             Count(form, reading)
+                             shown.Add(boxes.Texts.Count)
+                         Next
+                         Assert.Equal(Color.Red, CType(Member(form, "txt_PacketToday"), uc_TextBox).lbl.ForeColor)
+                         Assert.Equal("パケット量が設定値を超えています。" & vbCrLf & "ご注意ください。", boxes.Texts.Last())
+                     End Sub)
         ' Under 1,000 packets nothing; step 1 at 1,600 and 1,900 once; step 2 at 2,000.
         Assert.Equal({0, 1, 1, 2}, shown)
     End Sub

@@ -20,23 +20,19 @@ Public Class DataTests
     <Fact>
     Public Sub DataTabShowsEachMonthChargedByThePlan()
         InstallThreeMonths()
-        OnUi(Sub()
-                 Using boxes As New Boxes()
-                     Dim form As MainForm = OpenMainForm()
-                     Assert.Equal("1500", Shown(form, "txt_PacketToday"))
-                     Assert.Equal("187", Shown(form, "txt_ByteToday"))
-                     Assert.Equal("100", Shown(form, "txt_MoneyToday"))
-                     If Now.Day > 1 Then Assert.Equal("定額内", Shown(form, "txt_MoneyMonth1"))
-                     Assert.Equal("3000", Shown(form, "txt_PacketMonth2"))
-                     Assert.Equal("375", Shown(form, "txt_ByteMonth2"))
-                     Assert.Equal("400", Shown(form, "txt_MoneyMonth2"))
-                     Assert.Equal("6000", Shown(form, "txt_PacketMonth3"))
-                     Assert.Equal("定額超過", Shown(form, "txt_MoneyMonth3"))
-                     Assert.Equal("【au】二段階定額" & vbCrLf & "　1000ﾊﾟｹｯﾄまで定額" & vbCrLf & "　1000ﾊﾟｹｯﾄ～5000ﾊﾟｹｯﾄまで0.2円/ﾊﾟｹｯﾄ" & vbCrLf & "　5000ﾊﾟｹｯﾄ以上は定額" & vbCrLf, CType(Member(form, "lbl_Plan"), Label).Text)
-                     Assert.Empty(boxes.Texts)
-                     form.Dispose()
-                 End Using
-             End Sub)
+        WithMainForm(Sub(form, boxes)
+                         Assert.Equal("1500", Shown(form, "txt_PacketToday"))
+                         Assert.Equal("187", Shown(form, "txt_ByteToday"))
+                         Assert.Equal("100", Shown(form, "txt_MoneyToday"))
+                         If Now.Day > 1 Then Assert.Equal("定額内", Shown(form, "txt_MoneyMonth1"))
+                         Assert.Equal("3000", Shown(form, "txt_PacketMonth2"))
+                         Assert.Equal("375", Shown(form, "txt_ByteMonth2"))
+                         Assert.Equal("400", Shown(form, "txt_MoneyMonth2"))
+                         Assert.Equal("6000", Shown(form, "txt_PacketMonth3"))
+                         Assert.Equal("定額超過", Shown(form, "txt_MoneyMonth3"))
+                         Assert.Equal("【au】二段階定額" & vbCrLf & "　1000ﾊﾟｹｯﾄまで定額" & vbCrLf & "　1000ﾊﾟｹｯﾄ～5000ﾊﾟｹｯﾄまで0.2円/ﾊﾟｹｯﾄ" & vbCrLf & "　5000ﾊﾟｹｯﾄ以上は定額" & vbCrLf, CType(Member(form, "lbl_Plan"), Label).Text)
+                         Assert.Empty(boxes.Texts)
+                     End Sub)
     End Sub
 
     <Fact>
@@ -45,12 +41,7 @@ Public Class DataTests
         Reset()
         File.Move(plan, plan & ".away")
         Try
-            OnUi(Sub()
-                     Using boxes As New Boxes()
-                         OpenMainForm().Dispose()
-                         Assert.Equal({"ファイルがありません", "ファイルがありません"}, boxes.Texts.Take(2))
-                     End Using
-                 End Sub)
+            WithMainForm(Sub(form, boxes) Assert.Equal({"ファイルがありません", "ファイルがありません"}, boxes.Texts.Take(2)))
         Finally
             File.Move(plan & ".away", plan)
         End Try
@@ -59,20 +50,16 @@ Public Class DataTests
     <Fact>
     Public Sub RecomputeChargesByTheChosenPlanAndShowsTheDataTab()
         InstallThreeMonths()
-        OnUi(Sub()
-                 Using boxes As New Boxes()
-                     Dim form As MainForm = OpenMainForm()
-                     Click(form, "mnu_GraphForcus")
-                     CType(Member(form, "cmb_Plan"), ComboBox).SelectedIndex = 0
-                     Click(form, "mnu_GetPacket")
-                     Assert.Equal(0, Tabs(form).SelectedIndex)
-                     Assert.True(Member(form, "pnl_Main").Visible)
-                     ' W:従量制 charges 0.1 yen a packet from the first.
-                     Assert.Equal("150", Shown(form, "txt_MoneyToday"))
-                     Assert.Equal("600", Shown(form, "txt_MoneyMonth3"))
-                     form.Dispose()
-                 End Using
-             End Sub)
+        WithMainForm(Sub(form, boxes)
+                         Click(form, "mnu_GraphForcus")
+                         CType(Member(form, "cmb_Plan"), ComboBox).SelectedIndex = 0
+                         Click(form, "mnu_GetPacket")
+                         Assert.Equal(0, Tabs(form).SelectedIndex)
+                         Assert.True(Member(form, "pnl_Main").Visible)
+                         ' W:従量制 charges 0.1 yen a packet from the first.
+                         Assert.Equal("150", Shown(form, "txt_MoneyToday"))
+                         Assert.Equal("600", Shown(form, "txt_MoneyMonth3"))
+                     End Sub)
     End Sub
 
     <Theory>
@@ -83,14 +70,10 @@ Public Class DataTests
         WriteMonth(3, "1,1,1,0")
         WriteMonth(14, "1,1,1,0")
         File.WriteAllText(Path.Combine(Folder, "data", "memo.txt"), "")
-        OnUi(Sub()
-                 Using boxes As New Boxes(answer)
-                     Dim form As MainForm = OpenMainForm()
-                     Click(form, "mnu_Delete")
-                     Assert.Equal("3ヶ月以上前のデータを削除します。" & vbCrLf & "よろしいですか？", boxes.Texts.Single())
-                     form.Dispose()
-                 End Using
-             End Sub)
+        WithMainForm(Sub(form, boxes)
+                         Click(form, "mnu_Delete")
+                         Assert.Equal("3ヶ月以上前のデータを削除します。" & vbCrLf & "よろしいですか？", boxes.Texts.Single())
+                     End Sub, answer)
         Assert.Equal(left, Directory.GetFiles(Path.Combine(Folder, "data")).Length)
         For months As Integer = 0 To 2
             Assert.True(File.Exists(DataFile(months)))
@@ -100,28 +83,24 @@ Public Class DataTests
     <Fact>
     Public Sub GraphDrawsBarsAndRunningTotalsAndRedrawsOnResize()
         InstallThreeMonths()
-        OnUi(Sub()
-                 Using boxes As New Boxes()
-                     Dim form As MainForm = OpenMainForm()
-                     Click(form, "mnu_ReDraw")
-                     Assert.True(Member(form, "pnl_Graph").Visible)
-                     Dim graph As PictureBox = CType(Member(form, "pb_Graph"), PictureBox)
-                     Dim drawn As Bitmap = CType(graph.Image, Bitmap)
-                     Dim colours As New HashSet(Of Integer)
-                     For x As Integer = 0 To drawn.Width - 1
-                         For y As Integer = 0 To drawn.Height - 1
-                             colours.Add(drawn.GetPixel(x, y).ToArgb())
+        WithMainForm(Sub(form, boxes)
+                         Click(form, "mnu_ReDraw")
+                         Assert.True(Member(form, "pnl_Graph").Visible)
+                         Dim graph As PictureBox = CType(Member(form, "pb_Graph"), PictureBox)
+                         Dim drawn As Bitmap = CType(graph.Image, Bitmap)
+                         Dim colours As New HashSet(Of Integer)
+                         For x As Integer = 0 To drawn.Width - 1
+                             For y As Integer = 0 To drawn.Height - 1
+                                 colours.Add(drawn.GetPixel(x, y).ToArgb())
+                             Next
                          Next
-                     Next
-                     Assert.Contains(Color.Red.ToArgb(), colours)
-                     Assert.Contains(Color.LightYellow.ToArgb(), colours)
-                     Assert.Contains(Color.LightGray.ToArgb(), colours)
-                     form.Size = New Size(form.Width - 10, form.Height - 10)
-                     Assert.NotSame(drawn, graph.Image)
-                     Assert.Empty(boxes.Texts)
-                     form.Dispose()
-                 End Using
-             End Sub)
+                         Assert.Contains(Color.Red.ToArgb(), colours)
+                         Assert.Contains(Color.LightYellow.ToArgb(), colours)
+                         Assert.Contains(Color.LightGray.ToArgb(), colours)
+                         form.Size = New Size(form.Width - 10, form.Height - 10)
+                         Assert.NotSame(drawn, graph.Image)
+                         Assert.Empty(boxes.Texts)
+                     End Sub)
     End Sub
 
 End Class

@@ -17,21 +17,17 @@ Public Class SettingsTests
     <InlineData(DialogResult.Cancel, 60)>
     Public Sub SaveWritesTheSettingsAfterOk(ByVal answer As DialogResult, ByVal seconds As Integer)
         Install()
-        OnUi(Sub()
-                 Using boxes As New Boxes(answer)
-                     Dim form As MainForm = OpenMainForm()
-                     CType(Member(form, "cmb_Plan"), ComboBox).SelectedIndex = 3
-                     CType(Member(form, "txt_Interval"), TextBox).Text = "30"
-                     CType(Member(form, "chk_Alert"), CheckBox).Checked = True
-                     CType(Member(form, "txt_PacketAlert1"), TextBox).Text = "1000"
-                     CType(Member(form, "txt_PacketAlert2"), TextBox).Text = "500"
-                     CType(Member(form, "chk_Registry"), CheckBox).Checked = True
-                     CType(Member(form, "chk_Interface"), CheckBox).Checked = True
-                     Click(form, "mnu_Save")
-                     Assert.Equal(seconds * 1000, CType(Member(form, "Timer2"), Timer).Interval)
-                     form.Dispose()
-                 End Using
-             End Sub)
+        WithMainForm(Sub(form, boxes)
+                         CType(Member(form, "cmb_Plan"), ComboBox).SelectedIndex = 3
+                         CType(Member(form, "txt_Interval"), TextBox).Text = "30"
+                         CType(Member(form, "chk_Alert"), CheckBox).Checked = True
+                         CType(Member(form, "txt_PacketAlert1"), TextBox).Text = "1000"
+                         CType(Member(form, "txt_PacketAlert2"), TextBox).Text = "500"
+                         CType(Member(form, "chk_Registry"), CheckBox).Checked = True
+                         CType(Member(form, "chk_Interface"), CheckBox).Checked = True
+                         Click(form, "mnu_Save")
+                         Assert.Equal(seconds * 1000, CType(Member(form, "Timer2"), Timer).Interval)
+                     End Sub, answer)
         Dim settings As xmlClass = Saved()
         Assert.Equal(seconds, settings.Save_Second)
         If answer = DialogResult.OK Then
@@ -43,19 +39,15 @@ Public Class SettingsTests
     <Fact>
     Public Sub LeavingTheSettingsTabSavesOnlyAChange()
         Install()
-        OnUi(Sub()
-                 Using boxes As New Boxes()
-                     Dim form As MainForm = OpenMainForm()
-                     Tabs(form).SelectedIndex = 2
-                     Tabs(form).SelectedIndex = 1
-                     Assert.Empty(boxes.Texts)
-                     Tabs(form).SelectedIndex = 2
-                     CType(Member(form, "chk_Hide"), CheckBox).Checked = True
-                     Tabs(form).SelectedIndex = 0
-                     Assert.Equal({"設定を保存します。よろしいですか？", "設定を保存しました。"}, boxes.Texts)
-                     form.Dispose()
-                 End Using
-             End Sub)
+        WithMainForm(Sub(form, boxes)
+                         Tabs(form).SelectedIndex = 2
+                         Tabs(form).SelectedIndex = 1
+                         Assert.Empty(boxes.Texts)
+                         Tabs(form).SelectedIndex = 2
+                         CType(Member(form, "chk_Hide"), CheckBox).Checked = True
+                         Tabs(form).SelectedIndex = 0
+                         Assert.Equal({"設定を保存します。よろしいですか？", "設定を保存しました。"}, boxes.Texts)
+                     End Sub)
         Assert.True(Saved().Hide_Check)
     End Sub
 
@@ -69,35 +61,27 @@ Public Class SettingsTests
     <InlineData("txt_Interval", "-30", "30", "半角数字で入力してください")>
     Public Sub NumberFieldsKeepOnlyDigits(ByVal field As String, ByVal typed As String, ByVal kept As String, ByVal message As String)
         Install()
-        OnUi(Sub()
-                 Using boxes As New Boxes()
-                     Dim form As MainForm = OpenMainForm()
-                     Dim box As TextBox = CType(Member(form, field), TextBox)
-                     box.Text = typed
-                     Invoke(form, field & "_Validating", box, New CancelEventArgs())
-                     Assert.Equal(kept, box.Text)
-                     Assert.Equal(If(message Is Nothing, {}, {message}), boxes.Texts)
-                     form.Dispose()
-                 End Using
-             End Sub)
+        WithMainForm(Sub(form, boxes)
+                         Dim box As TextBox = CType(Member(form, field), TextBox)
+                         box.Text = typed
+                         Invoke(form, field & "_Validating", box, New CancelEventArgs())
+                         Assert.Equal(kept, box.Text)
+                         Assert.Equal(If(message Is Nothing, {}, {message}), boxes.Texts)
+                     End Sub)
     End Sub
 
     <Fact>
     Public Sub VersionScreenShowsTheVersionAndCloses()
         Install()
-        OnUi(Sub()
-                 Using boxes As New Boxes()
-                     Dim form As MainForm = OpenMainForm()
-                     Click(form, "mnu_version")
-                     Dim version As warning = Application.OpenForms.OfType(Of warning)().Single()
-                     Assert.Equal("ver." & GetType(MainForm).Assembly.GetName().Version.ToString() & vbCrLf, CType(Member(version, "lbl_version"), Label).Text)
-                     Assert.True(CType(Member(version, "lbl_version"), Label).Visible)
-                     Assert.False(CType(Member(version, "pb_Warning"), PictureBox).Visible)
-                     Assert.Equal("閉じる", Click(version, "MenuItem1").Text)
-                     Assert.True(version.IsDisposed)
-                     form.Dispose()
-                 End Using
-             End Sub)
+        WithMainForm(Sub(form, boxes)
+                         Click(form, "mnu_version")
+                         Dim version As warning = Application.OpenForms.OfType(Of warning)().Single()
+                         Assert.Equal("ver." & GetType(MainForm).Assembly.GetName().Version.ToString() & vbCrLf, CType(Member(version, "lbl_version"), Label).Text)
+                         Assert.True(CType(Member(version, "lbl_version"), Label).Visible)
+                         Assert.False(CType(Member(version, "pb_Warning"), PictureBox).Visible)
+                         Assert.Equal("閉じる", Click(version, "MenuItem1").Text)
+                         Assert.True(version.IsDisposed)
+                     End Sub)
     End Sub
 
 End Class

@@ -63,19 +63,15 @@ Public Class StartTests
     <Fact>
     Public Sub CloseMinimizesInsteadOfEnding()
         Install()
-        OnUi(Sub()
-                 Using boxes As New Boxes()
-                     Dim form As MainForm = OpenMainForm()
-                     CType(Member(form, "Timer1"), Timer).Enabled = False
-                     Application.DoEvents()
-                     Assert.False(Iconic("パケ☆すた"))
-                     Click(form, "mnu_Close")
-                     Assert.False(form.IsDisposed)
-                     Assert.True(Iconic("パケ☆すた"))
-                     Assert.Empty(boxes.Texts)
-                     form.Dispose()
-                 End Using
-             End Sub)
+        WithMainForm(Sub(form, boxes)
+                         CType(Member(form, "Timer1"), Timer).Enabled = False
+                         Application.DoEvents()
+                         Assert.False(Iconic("パケ☆すた"))
+                         Click(form, "mnu_Close")
+                         Assert.False(form.IsDisposed)
+                         Assert.True(Iconic("パケ☆すた"))
+                         Assert.Empty(boxes.Texts)
+                     End Sub)
     End Sub
 
 End Class
