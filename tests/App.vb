@@ -116,7 +116,7 @@ Public Module App
 
     ''' <summary>
     ''' True once the window manager holds the window of this title as iconic (minimized); waits
-    ''' a second at most, letting the UI thread run.
+    ''' a second at most.
     ''' </summary>
     Public Function Iconic(ByVal title As String) As Boolean
         For tries As Integer = 1 To 10
@@ -124,7 +124,6 @@ Public Module App
             Dim output As String = xprop.StandardOutput.ReadToEnd()
             xprop.WaitForExit()
             If output.Contains("Iconic") Then Return True
-            Application.DoEvents()
             Thread.Sleep(100)
         Next
         Return False

@@ -35,6 +35,31 @@ Public Class DataTests
                      End Sub)
     End Sub
 
+    ''' <summary>Each kind of step a plan line can hold, charged on today's packets.</summary>
+    <Theory>
+    <InlineData("0-:0.25", 10, "2")>
+    <InlineData("0-10000:0.05", 8000, "400")>
+    <InlineData("0-10000:0.05", 15000, "500")>
+    <InlineData("0-1000:0", 900, "定額内")>
+    <InlineData("0-1000:0;1000-:0.1", 1500, "50")>
+    <InlineData("0-1000:0;1000-5000:0.2", 3000, "400")>
+    <InlineData("0-1000:0;1000-5000:0.2", 8000, "800")>
+    <InlineData("0-1000:0;1000-2000:0;2000-:0.1", 2500, "50")>
+    <InlineData("0-1000:0;5000-:0", 6000, "定額超過")>
+    Public Sub PlanStepsChargeThePackets(ByVal steps As String, ByVal packets As Integer, ByVal charge As String)
+        Install()
+        WithMainForm(Sub(form, boxes)
+                         Dim plans As DataView = CType(Member(form, "plan_data"), DataView)
+                         plans.RowFilter = ""
+                         plans(0).Row("plan") = steps
+                         CType(Member(form, "cmb_Plan"), ComboBox).SelectedIndex = 0
+                         CType(Member(form, "txt_PacketToday"), uc_TextBox).TextValue = CStr(packets)
+                         Invoke(form, "Get_Plan")
+                         Assert.Equal(charge, Shown(form, "txt_MoneyToday"))
+                         Assert.Empty(boxes.Texts)
+                     End Sub)
+    End Sub
+
     <Fact>
     Public Sub MissingPlanOrSettingsFileSaysSo()
         Dim plan As String = Path.Combine(Folder, "plan.dat")
@@ -45,6 +70,14 @@ Public Class DataTests
         Finally
             File.Move(plan & ".away", plan)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub UnreadableMonthFileShowsTheErrorAndLogsIt()
+        Install()
+        WriteMonth(1, "3,many,0,0")
+        WithMainForm(Sub(form, boxes) Assert.Single(boxes.Texts))
+        Assert.StartsWith("■packet_dv■", File.ReadAllText(Path.Combine(Folder, "log.txt"), System.Text.Encoding.GetEncoding(932)))
     End Sub
 
     <Fact>

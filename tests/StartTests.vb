@@ -65,7 +65,6 @@ Public Class StartTests
         Install()
         WithMainForm(Sub(form, boxes)
                          CType(Member(form, "Timer1"), Timer).Enabled = False
-                         Application.DoEvents()
                          Assert.False(Iconic("パケ☆すた"))
                          Click(form, "mnu_Close")
                          Assert.False(form.IsDisposed)
