@@ -383,6 +383,7 @@ Partial Public Class MainForm
         '
         'cmb_Plan
         '
+        Me.cmb_Plan.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cmb_Plan.Font = New System.Drawing.Font("Tahoma", FontSize, System.Drawing.FontStyle.Regular)
         Me.cmb_Plan.Location = New System.Drawing.Point(60, 5)
         Me.cmb_Plan.Name = "cmb_Plan"

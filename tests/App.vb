@@ -129,6 +129,11 @@ Public Module App
         Return False
     End Function
 
+    ''' <summary>Runs the command in sh and waits for its end.</summary>
+    Public Sub Run(ByVal command As String)
+        Process.Start(New ProcessStartInfo("sh", "-c """ & command.Replace("""", "\""") & """") With {.UseShellExecute = False}).WaitForExit()
+    End Sub
+
     Public Function Click(ByVal form As Form, ByVal menuItem As String) As MenuItem
         Dim item As MenuItem = CType(Member(form, menuItem), MenuItem)
         item.PerformClick()
