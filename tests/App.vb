@@ -91,6 +91,22 @@ Public Module App
              End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Runs the program as MainClass.Main starts it, acting on its forms as Boxes.OtherForm does
+    ''' while its message boxes are answered as given; returns the boxes with their texts.
+    ''' </summary>
+    Public Function RunProgram(ByVal act As Action(Of Form, Boxes), ByVal ParamArray answers() As DialogResult) As Boxes
+        Dim boxes As Boxes = Nothing
+        OnUi(Sub()
+                 Using b As New Boxes(answers)
+                     boxes = b
+                     b.OtherForm = Sub(f) act(f, b)
+                     MainClass.Main()
+                 End Using
+             End Sub)
+        Return boxes
+    End Function
+
     Public Function Member(ByVal target As Object, ByVal name As String) As Object
         Dim p As PropertyInfo = target.GetType().GetProperty(name, Flags)
         If p IsNot Nothing Then Return p.GetValue(target, Nothing)

@@ -7,16 +7,10 @@ Public Class StartTests
     <Fact>
     Public Sub FirstLaunchYesWritesTheFilesAndSaysSo()
         Reset()
-        Dim boxes As Boxes = Nothing
-        OnUi(Sub()
-                 boxes = New Boxes()
-                 boxes.OtherForm = Sub(f)
-                                       If TypeOf f Is warning AndAlso f.Visible Then Click(f, "MenuItem1")
-                                       If TypeOf f Is MainForm AndAlso boxes.Texts.Count = 1 Then Click(f, "mnu_End")
-                                   End Sub
-                 MainClass.Main()
-                 boxes.Dispose()
-             End Sub)
+        Dim boxes As Boxes = RunProgram(Sub(f, b)
+                                            If TypeOf f Is warning AndAlso f.Visible Then Click(f, "MenuItem1")
+                                            If TypeOf f Is MainForm AndAlso b.Texts.Count = 1 Then Click(f, "mnu_End")
+                                        End Sub)
         Assert.StartsWith("初回起動のため初期ファイルを作成しました。", boxes.Texts(0))
         Assert.True(Directory.Exists(Path.Combine(Folder, "data")))
         Dim config As String = File.ReadAllText(Path.Combine(Folder, "config.xml"))
@@ -26,14 +20,9 @@ Public Class StartTests
     <Fact>
     Public Sub FirstLaunchNoEndsWithNoFiles()
         Reset()
-        OnUi(Sub()
-                 Using boxes As New Boxes()
-                     boxes.OtherForm = Sub(f)
-                                           If TypeOf f Is warning AndAlso f.Visible Then Click(f, "MenuItem2")
-                                       End Sub
-                     MainClass.Main()
-                 End Using
-             End Sub)
+        RunProgram(Sub(f, b)
+                       If TypeOf f Is warning AndAlso f.Visible Then Click(f, "MenuItem2")
+                   End Sub)
         Assert.False(File.Exists(Path.Combine(Folder, "config.xml")))
         Assert.False(Directory.Exists(Path.Combine(Folder, "data")))
     End Sub
@@ -42,18 +31,12 @@ Public Class StartTests
     Public Sub LaterLaunchMinimizesItselfAndEndsOnlyAfterOk()
         Install()
         Dim states As New List(Of Boolean)
-        Dim boxes As Boxes = Nothing
-        OnUi(Sub()
-                 boxes = New Boxes(DialogResult.Cancel, DialogResult.OK)
-                 boxes.OtherForm = Sub(f)
-                                       If TypeOf f Is MainForm AndAlso Not CType(Member(f, "Timer1"), Timer).Enabled AndAlso states.Count = boxes.Texts.Count AndAlso states.Count < 2 Then
-                                           states.Add(Iconic("パケ☆すた"))
-                                           Click(f, "mnu_End")
-                                       End If
-                                   End Sub
-                 MainClass.Main()
-                 boxes.Dispose()
-             End Sub)
+        Dim boxes As Boxes = RunProgram(Sub(f, b)
+                                            If TypeOf f Is MainForm AndAlso Not CType(Member(f, "Timer1"), Timer).Enabled AndAlso states.Count = b.Texts.Count AndAlso states.Count < 2 Then
+                                                states.Add(Iconic("パケ☆すた"))
+                                                Click(f, "mnu_End")
+                                            End If
+                                        End Sub, DialogResult.Cancel, DialogResult.OK)
         ' Minimized at the start; the first 常駐終了 was cancelled and the program stayed; the
         ' second ended it.
         Assert.Equal({"常駐を終了します。よろしいですか？", "常駐を終了します。よろしいですか？"}, boxes.Texts)

@@ -47,28 +47,22 @@ Public Class TabTests
         Install(Sub(settings) settings.Plan_Select = 2)
         Dim pressedAt As Date = Date.MaxValue
         Dim kept() As Boolean = Nothing
-        Dim boxes As Boxes = Nothing
-        OnUi(Sub()
-                 boxes = New Boxes()
-                 boxes.OtherForm = Sub(f)
-                                       If CType(Member(f, "Timer1"), Timer).Enabled OrElse kept IsNot Nothing Then Return
-                                       Dim plan As ComboBox = CType(Member(f, "cmb_Plan"), ComboBox)
-                                       Dim interval As TextBox = CType(Member(f, "txt_Interval"), TextBox)
-                                       If pressedAt = Date.MaxValue Then
-                                           Click(f, "mnu_ConfigForcus")
-                                           Run("xdotool windowactivate --sync $(xwininfo -root -tree | grep -a '""パケ☆すた""' | awk '{print $1}')")
-                                           plan.Focus()
-                                           Run("xdotool key BackSpace")
-                                           pressedAt = Now
-                                       ElseIf interval.Focused OrElse Now > pressedAt.AddSeconds(5) Then
-                                           kept = {interval.Focused, plan.SelectedIndex = 2}
-                                           Click(f, "mnu_DataForcus")
-                                           Click(f, "mnu_End")
-                                       End If
-                                   End Sub
-                 MainClass.Main()
-                 boxes.Dispose()
-             End Sub)
+        Dim boxes As Boxes = RunProgram(Sub(f, b)
+                                            If CType(Member(f, "Timer1"), Timer).Enabled OrElse kept IsNot Nothing Then Return
+                                            Dim plan As ComboBox = CType(Member(f, "cmb_Plan"), ComboBox)
+                                            Dim interval As TextBox = CType(Member(f, "txt_Interval"), TextBox)
+                                            If pressedAt = Date.MaxValue Then
+                                                Click(f, "mnu_ConfigForcus")
+                                                Run("xdotool windowactivate --sync $(xwininfo -root -tree | grep -a '""パケ☆すた""' | awk '{print $1}')")
+                                                plan.Focus()
+                                                Run("xdotool key BackSpace")
+                                                pressedAt = Now
+                                            ElseIf interval.Focused OrElse Now > pressedAt.AddSeconds(5) Then
+                                                kept = {interval.Focused, plan.SelectedIndex = 2}
+                                                Click(f, "mnu_DataForcus")
+                                                Click(f, "mnu_End")
+                                            End If
+                                        End Sub)
         Assert.Equal({True, True}, kept)
         ' Only 常駐終了 asked: the tab change found no setting changed.
         Assert.Equal({"常駐を終了します。よろしいですか？"}, boxes.Texts)
