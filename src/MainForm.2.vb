@@ -567,6 +567,8 @@ Partial Public Class MainForm
         Me.pnl_Main.ResumeLayout(False)
         Me.pnl_Graph.ResumeLayout(False)
         Me.pnl_Config.ResumeLayout(False)
+        Me.SmartphoneTab1.ResumeLayout(False)
+        Me.ResumeLayout(False)
     End Sub
 
     Friend WithEvents mainMenu1 As System.Windows.Forms.MainMenu

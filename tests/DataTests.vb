@@ -72,12 +72,19 @@ Public Class DataTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub UnreadableMonthFileShowsTheErrorAndLogsIt()
+    ''' <summary>A line that does not read, or one without its sent bytes, which stops the totals.</summary>
+    <Theory>
+    <InlineData("3,many,0,0", "■packet_dv■")>
+    <InlineData("3,100", "■MainForm_Load②■")>
+    Public Sub UnreadableMonthFileShowsTheErrorAndLogsIt(ByVal line As String, ByVal logged As String)
         Install()
-        WriteMonth(1, "3,many,0,0")
-        WithMainForm(Sub(form, boxes) Assert.Single(boxes.Texts))
-        Assert.StartsWith("■packet_dv■", File.ReadAllText(Path.Combine(Folder, "log.txt"), System.Text.Encoding.GetEncoding(932)))
+        WriteMonth(1, line)
+        WithMainForm(Sub(form, boxes)
+                         Assert.Single(boxes.Texts)
+                         ' The form is laid out all the same: the tab strip lies along its bottom.
+                         Assert.Equal(New Rectangle(0, form.ClientSize.Height - 25, form.ClientSize.Width, 25), Tabs(form).Bounds)
+                     End Sub)
+        Assert.StartsWith(logged, File.ReadAllText(Path.Combine(Folder, "log.txt"), System.Text.Encoding.GetEncoding(932)))
     End Sub
 
     <Fact>
