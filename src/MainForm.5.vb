@@ -347,6 +347,9 @@ Partial Public Class MainForm
             For cnt = 1 To (intSum.ToString.Length - 1)
                 strLabel &= "0"
             Next
+            ' The gridline is one step of the leading digit below the largest month, 2,000 KB for
+            ' 3,500 KB. A month that starts with 1 steps down to the digit below: 900 KB for 1,500 KB.
+            If strLabel.StartsWith("0") Then strLabel = "9" & Mid(strLabel, 3)
 
             Point1 = New Point(intMargin + 1, Graph_Bottom)
 

@@ -123,14 +123,17 @@ Public Class DataTests
     <Fact>
     Public Sub GraphDrawsBarsAndRunningTotalsAndRedrawsOnResize()
         InstallThreeMonths()
+        ' The largest month, 1,500 KB, starts with 1: its gridlines still stand above the baseline.
+        WriteMonth(2, "1,1000000,536000,0")
         WithMainForm(Sub(form, boxes)
                          Click(form, "mnu_ReDraw")
                          Assert.True(Member(form, "pnl_Graph").Visible)
                          Dim graph As PictureBox = CType(Member(form, "pb_Graph"), PictureBox)
                          Dim drawn As Bitmap = CType(graph.Image, Bitmap)
                          Dim colours As New HashSet(Of Integer)
+                         ' Above the baseline, which lies 60 pixels above the bottom.
                          For x As Integer = 0 To drawn.Width - 1
-                             For y As Integer = 0 To drawn.Height - 1
+                             For y As Integer = 0 To drawn.Height - 64
                                  colours.Add(drawn.GetPixel(x, y).ToArgb())
                              Next
                          Next
