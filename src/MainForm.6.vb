@@ -303,8 +303,8 @@ Partial Public Class MainForm
 
 #Region "アラート(KB/MB)入力規制"
     ''' <summary>
-    ''' Keeps only the ASCII digits 0–9 and shows a message if anything was removed. An empty field
-    ''' becomes "0".
+    ''' Keeps only the ASCII digits 0–9 and shows a message if anything was removed. An empty field,
+    ''' or one that keeps no digit, becomes "0".
     ''' </summary>
     Private Sub txt_PacketAlert1_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txt_PacketAlert1.Validating
         Dim check As Boolean = True
@@ -323,6 +323,7 @@ Partial Public Class MainForm
                 End If
             Next
             txt_PacketAlert1.Text = StrReverse(buf.ToString)
+            If txt_PacketAlert1.Text = "" Then txt_PacketAlert1.Text = "0"
 
             If Not check Then
                 MessageBox.Show("半角数字で入力してください", "入力規制", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
@@ -348,6 +349,7 @@ Partial Public Class MainForm
                 End If
             Next
             txt_PacketAlert2.Text = StrReverse(buf.ToString)
+            If txt_PacketAlert2.Text = "" Then txt_PacketAlert2.Text = "0"
 
             If Not check Then
                 MessageBox.Show("半角数字で入力してください", "入力規制", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
@@ -360,7 +362,7 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Same digit filtering as the alert fields, plus a range check of 5 to 9999 seconds. An empty
-    ''' field becomes "5".
+    ''' field, or one that keeps no digit, becomes "5".
     ''' </summary>
     Private Sub txt_Interval_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txt_Interval.Validating
         Dim check As Boolean = True
@@ -377,6 +379,7 @@ Partial Public Class MainForm
                 End If
             Next
             txt_Interval.Text = StrReverse(buf.ToString)
+            If txt_Interval.Text = "" Then txt_Interval.Text = "5"
 
             If Not check Then
                 MessageBox.Show("半角数字で入力してください", "入力規制", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)

@@ -96,8 +96,9 @@ Partial Public Class MainForm
                 Change_Flag = True
             End If
 
-            ' CLng needs numeric text here. Empty or non-numeric text in the interval or alert
-            ' boxes makes the conversion throw.
+            ' CLng needs numeric text here. A tab change by the menu does not move the focus, so
+            ' it is moved off the field being edited first, whose Validating then fills or cleans it.
+            SmartphoneTab1.Focus()
             If cls.Save_Second <> CLng(txt_Interval.Text) Then
                 Change_Flag = True
             End If

@@ -47,13 +47,22 @@ Public Class SettingsTests
                          CType(Member(form, "chk_Hide"), CheckBox).Checked = True
                          Tabs(form).SelectedIndex = 0
                          Assert.Equal({"設定を保存します。よろしいですか？", "設定を保存しました。"}, boxes.Texts)
+                         ' An interval cleared and left by タブ移動, which moves no focus, becomes 5 and is saved.
+                         Tabs(form).SelectedIndex = 2
+                         Dim interval As TextBox = CType(Member(form, "txt_Interval"), TextBox)
+                         interval.Focus()
+                         interval.Text = ""
+                         Click(form, "mnu_Right")
+                         Assert.Equal(4, boxes.Texts.Count)
                      End Sub)
         Assert.True(Saved().Hide_Check)
+        Assert.Equal(5, Saved().Save_Second)
     End Sub
 
     ''' <summary>The number fields keep ASCII digits only; the interval stays within 5 to 9999 s.</summary>
     <Theory>
     <InlineData("txt_PacketAlert1", "1a2３4", "124", "半角数字で入力してください")>
+    <InlineData("txt_PacketAlert1", "abc", "0", "半角数字で入力してください")>
     <InlineData("txt_PacketAlert2", "", "0", Nothing)>
     <InlineData("txt_Interval", "", "5", Nothing)>
     <InlineData("txt_Interval", "4", "4", "5秒以上で指定してください")>
