@@ -35,12 +35,12 @@ Public Class warning
                 lbl_version.Location = New Point(Screen.PrimaryScreen.WorkingArea.Width \ 2 - 100 + 10, Screen.PrimaryScreen.WorkingArea.Height \ 2 - 80 + 150)
             End If
         Else
-            pb_Warning.Size = New Size(400, 400)
-            pb_Warning.Location = New Point(Screen.PrimaryScreen.WorkingArea.Width \ 2 - 200, Screen.PrimaryScreen.WorkingArea.Height \ 2 - 200)
-            pb_Version.Size = New Size(400, 400)
-            pb_Version.Location = New Point(Screen.PrimaryScreen.WorkingArea.Width \ 2 - 200, Screen.PrimaryScreen.WorkingArea.Height \ 2 - 200)
+            pb_Warning.Size = New Size(200, 200)
+            pb_Warning.Location = New Point(Screen.PrimaryScreen.WorkingArea.Width \ 2 - 100, Screen.PrimaryScreen.WorkingArea.Height \ 2 - 80)
+            pb_Version.Size = New Size(200, 200)
+            pb_Version.Location = New Point(Screen.PrimaryScreen.WorkingArea.Width \ 2 - 100, Screen.PrimaryScreen.WorkingArea.Height \ 2 - 80)
 
-            lbl_version.Location = New Point(Screen.PrimaryScreen.WorkingArea.Width \ 2 - 200 + 20, Screen.PrimaryScreen.WorkingArea.Height \ 2 - 200 + 300)
+            lbl_version.Location = New Point(Screen.PrimaryScreen.WorkingArea.Width \ 2 - 100 + 10, Screen.PrimaryScreen.WorkingArea.Height \ 2 - 80 + 150)
         End If
 
         pb_Warning.SizeMode = PictureBoxSizeMode.StretchImage

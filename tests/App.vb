@@ -136,19 +136,19 @@ Public Module App
     ''' </summary>
     Public Function Iconic(ByVal title As String) As Boolean
         For tries As Integer = 1 To 10
-            Dim xprop As Process = Process.Start(New ProcessStartInfo("xprop", "-name " & title & " WM_STATE") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Dim output As String = xprop.StandardOutput.ReadToEnd()
-            xprop.WaitForExit()
-            If output.Contains("Iconic") Then Return True
+            If Run("xprop -name " & title & " WM_STATE").Contains("Iconic") Then Return True
             Thread.Sleep(100)
         Next
         Return False
     End Function
 
-    ''' <summary>Runs the command in sh and waits for its end.</summary>
-    Public Sub Run(ByVal command As String)
-        Process.Start(New ProcessStartInfo("sh", "-c """ & command.Replace("""", "\""") & """") With {.UseShellExecute = False}).WaitForExit()
-    End Sub
+    ''' <summary>Runs the command in sh, waits for its end and returns what it printed.</summary>
+    Public Function Run(ByVal command As String) As String
+        Dim shell As Process = Process.Start(New ProcessStartInfo("sh", "-c """ & command.Replace("""", "\""") & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim output As String = shell.StandardOutput.ReadToEnd()
+        shell.WaitForExit()
+        Return output
+    End Function
 
     Public Function Click(ByVal form As Form, ByVal menuItem As String) As MenuItem
         Dim item As MenuItem = CType(Member(form, menuItem), MenuItem)

@@ -1,5 +1,6 @@
 Imports System.ComponentModel
 Imports System.IO
+Imports System.Text.RegularExpressions
 Imports System.Xml.Serialization
 Imports PackeSta
 
@@ -91,6 +92,23 @@ Public Class SettingsTests
                          Assert.Equal("閉じる", Click(version, "MenuItem1").Text)
                          Assert.True(version.IsDisposed)
                      End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The program's first launch on a 240 × 320 screen at 96 DPI, as a QVGA phone has: each window of
+    ''' the warning form, which the version screen reuses, starts on the screen.
+    ''' </summary>
+    <Fact>
+    Public Sub WarningScreenFitsASmallScreen()
+        Reset()
+        ' Windows of 100 × 100 pixels or more: the manager's frame, the form, its client and the picture.
+        Const Large As String = "[0-9][0-9][0-9]x[0-9][0-9][0-9]"
+        Dim tree As String = Run("cd '" & Folder & "' && xvfb-run -a -s '-screen 0 240x320x24' sh -c '" &
+                                 "matchbox-window-manager -use_titlebar no >/dev/null 2>&1 & MONO_IOMAP=all mono PackeSta.exe >/dev/null 2>&1 & p=$!; " &
+                                 "for i in $(seq 60); do [ $(xwininfo -root -tree | grep -c " & Large & ") -ge 5 ] && break; sleep 0.5; done; xwininfo -root -tree; kill $p'")
+        Dim windows() As Match = Regex.Matches(tree, Large & "\S*\s+\+(-?\d+)\+(-?\d+)").Cast(Of Match)().ToArray()
+        Assert.Equal(5, windows.Length)
+        Assert.All(windows, Sub(w) Assert.True(CInt(w.Groups(1).Value) >= 0 And CInt(w.Groups(2).Value) >= 0, tree))
     End Sub
 
 End Class
