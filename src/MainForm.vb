@@ -128,7 +128,7 @@ Partial Public Class MainForm
     ''' desktop. A synthesized key press needs two calls: one without flags for key down, then one
     ''' with KEYEVENTF_KEYUP, or the key stays held down.
     ''' </summary>
-    Private Declare Sub keybd_event Lib "CoreDll.dll" (ByVal bVk As Byte, ByVal bScan As Byte, ByVal dwFlags As Long, ByVal dwExtraInfo As Long)
+    Private Declare Sub keybd_event Lib "CoreDll.dll" (ByVal bVk As Byte, ByVal bScan As Byte, ByVal dwFlags As Integer, ByVal dwExtraInfo As Integer)
     ''' <summary>
     ''' hWnd is a 32-bit Integer, which fits a window handle on Windows CE. nCmdShow takes the
     ''' standard Win32 show codes, for example 0 to hide and 5 to show.

@@ -58,7 +58,7 @@ int ShowWindow(int hWnd, int nCmdShow)
     return done;
 }
 
-void keybd_event(unsigned char bVk, unsigned char bScan, long dwFlags, long dwExtraInfo)
+void keybd_event(unsigned char bVk, unsigned char bScan, unsigned int dwFlags, unsigned int dwExtraInfo)
 {
     Display *display = open_display();
     KeySym sym;
