@@ -29,17 +29,17 @@ Partial Public Class MainForm
             Dim fi() As String
             FileName = GetAssmblyDirecrtory() & "\plan.dat"
             If File.Exists(FileName) Then
-                Dim f As New FileStream(FileName, FileMode.OpenOrCreate, FileAccess.Read)
-                Dim reader As New StreamReader(f, enc_jis)
-                Do Until reader.EndOfStream
-                    fi = reader.ReadLine.Split(",")
-                    dr = dt.NewRow
-                    ' ItemArray converts the first field to the Integer id column. A line with a
-                    ' non-numeric id, or with more than three fields, throws. The rows added
-                    ' before it are kept and still returned.
-                    dr.ItemArray = fi
-                    dt.Rows.Add(dr)
-                Loop
+                Using f As New FileStream(FileName, FileMode.OpenOrCreate, FileAccess.Read), reader As New StreamReader(f, enc_jis)
+                    Do Until reader.EndOfStream
+                        fi = reader.ReadLine.Split(",")
+                        dr = dt.NewRow
+                        ' ItemArray converts the first field to the Integer id column. A line with a
+                        ' non-numeric id, or with more than three fields, throws. The rows added
+                        ' before it are kept and still returned.
+                        dr.ItemArray = fi
+                        dt.Rows.Add(dr)
+                    Loop
+                End Using
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)

@@ -42,9 +42,9 @@ Partial Public Class MainForm
             'ファイルの存在判定
             If File.Exists(FileName) = True Then   '正常に動作するファイル
 
-                ' This local fs hides the Shared field of the same name. The Finally block below
-                ' acts on the field, not on this stream.
-                Dim fs As New FileStream(FileName, FileMode.OpenOrCreate, FileAccess.Read)
+                ' The stream is kept in the Shared fs, so the Finally block below closes it also when
+                ' a line fails to read.
+                fs = New FileStream(FileName, FileMode.OpenOrCreate, FileAccess.Read)
                 Dim sw As New StreamReader(fs, enc_jis)
 
                 Dim urlStr(), strData As String
@@ -538,6 +538,8 @@ Partial Public Class MainForm
                 pktFolder.Close()
                 pktFolder = Nothing
             End If
+            If imodemsistate_key IsNot Nothing Then imodemsistate_key.Close()
+            If igprsstate_key IsNot Nothing Then igprsstate_key.Close()
         End Try
 
     End Sub

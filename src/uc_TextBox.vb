@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 Public Class uc_TextBox
 
-    Private textMessage As String = ""
+    Private textMessage As String = "0"
 
     Public Sub New()
 
