@@ -156,9 +156,7 @@ Partial Public Class MainForm
         objMsgFont.Quality = LogFontQuality.ClearType
         objMsgFont.FaceName = "Tahoma"
         objMsgFont.Width = 6
-        ' WM_SETTEXT is &HC, so this sets the font height to 12. Changing that constant also
-        ' changes the chart text size.
-        objMsgFont.Height = WM_SETTEXT
+        objMsgFont.Height = 12
         Dim gf As Font = New Font(objMsgFont.FaceName, objMsgFont.Height, GraphicsUnit.Pixel)
 
         Dim intSiz2Pen As New Pen(intStringColor, 1)

@@ -162,7 +162,7 @@ Partial Public Class MainForm
         Me.lbl_Plan.Font = New System.Drawing.Font("Tahoma", FontSize, System.Drawing.FontStyle.Regular)
         Me.lbl_Plan.Location = New System.Drawing.Point(4, 4)
         Me.lbl_Plan.Name = "lbl_Plan"
-        Me.lbl_Plan.Size = New System.Drawing.Size(220, VK_DOWN)
+        Me.lbl_Plan.Size = New System.Drawing.Size(220, 40)
         Me.lbl_Plan.Text = "プラン"
         '
         'lbl_Byte
@@ -387,7 +387,7 @@ Partial Public Class MainForm
         Me.cmb_Plan.Font = New System.Drawing.Font("Tahoma", FontSize, System.Drawing.FontStyle.Regular)
         Me.cmb_Plan.Location = New System.Drawing.Point(60, 5)
         Me.cmb_Plan.Name = "cmb_Plan"
-        Me.cmb_Plan.Size = New System.Drawing.Size(166, VK_CONTROL)
+        Me.cmb_Plan.Size = New System.Drawing.Size(166, 17)
         Me.cmb_Plan.TabIndex = 1
         '
         'lbl_Interval
@@ -403,7 +403,7 @@ Partial Public Class MainForm
         Me.txt_Interval.Font = New System.Drawing.Font("Tahoma", FontSize, System.Drawing.FontStyle.Regular)
         Me.txt_Interval.Location = New System.Drawing.Point(60, 27)
         Me.txt_Interval.Name = "txt_Interval"
-        Me.txt_Interval.Size = New System.Drawing.Size(60, VK_CONTROL)
+        Me.txt_Interval.Size = New System.Drawing.Size(60, 17)
         Me.txt_Interval.TabIndex = 16
         '
         'lbl_Interval_minute
@@ -421,7 +421,7 @@ Partial Public Class MainForm
         Me.chk_Alert.Location = New System.Drawing.Point(6, 45)
         Me.chk_Alert.Name = "chk_Alert"
         Me.chk_Alert.Size = New System.Drawing.Size(73, 20)
-        Me.chk_Alert.TabIndex = VK_CONTROL
+        Me.chk_Alert.TabIndex = 17
         Me.chk_Alert.Text = "アラート使用"
         '
         'txt_PacketAlert1
