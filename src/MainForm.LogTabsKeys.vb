@@ -172,28 +172,22 @@ Partial Public Class MainForm
                 If txt_PacketAlert1.Focused Then
                     ' Shift is held down around the Tab press and released last, so the system
                     ' sees Shift+Tab and focus moves back one field.
-                    Call keybd_event(CByte(System.Windows.Forms.Keys.ShiftKey), CByte(&H0), 0, 0)
-                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), CByte(&H0), 0, 0) '押す
-                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), CByte(&H0), 2 _
-                    , 0) '離す
-                    Call keybd_event(CByte(System.Windows.Forms.Keys.ShiftKey), CByte(&H0), 2 _
-                    , 0)
+                    Call keybd_event(CByte(System.Windows.Forms.Keys.ShiftKey), 0, 0, 0)
+                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), 0, 0, 0) '押す
+                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), 0, KEYEVENTF_KEYUP, 0) '離す
+                    Call keybd_event(CByte(System.Windows.Forms.Keys.ShiftKey), 0, KEYEVENTF_KEYUP, 0)
                 End If
                 If txt_PacketAlert2.Focused Then
-                    Call keybd_event(CByte(System.Windows.Forms.Keys.ShiftKey), CByte(&H0), 0, 0)
-                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), CByte(&H0), 0, 0) '押す
-                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), CByte(&H0), 2 _
-                    , 0) '離す
-                    Call keybd_event(CByte(System.Windows.Forms.Keys.ShiftKey), CByte(&H0), 2 _
-                    , 0)
+                    Call keybd_event(CByte(System.Windows.Forms.Keys.ShiftKey), 0, 0, 0)
+                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), 0, 0, 0) '押す
+                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), 0, KEYEVENTF_KEYUP, 0) '離す
+                    Call keybd_event(CByte(System.Windows.Forms.Keys.ShiftKey), 0, KEYEVENTF_KEYUP, 0)
                 End If
                 If txt_Interval.Focused Then
-                    Call keybd_event(CByte(System.Windows.Forms.Keys.ShiftKey), CByte(&H0), 0, 0)
-                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), CByte(&H0), 0, 0) '押す
-                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), CByte(&H0), 2 _
-                    , 0) '離す
-                    Call keybd_event(CByte(System.Windows.Forms.Keys.ShiftKey), CByte(&H0), 2 _
-                    , 0)
+                    Call keybd_event(CByte(System.Windows.Forms.Keys.ShiftKey), 0, 0, 0)
+                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), 0, 0, 0) '押す
+                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), 0, KEYEVENTF_KEYUP, 0) '離す
+                    Call keybd_event(CByte(System.Windows.Forms.Keys.ShiftKey), 0, KEYEVENTF_KEYUP, 0)
                 End If
             End If
 
@@ -201,29 +195,24 @@ Partial Public Class MainForm
                 '下が押されたら
                 If txt_PacketAlert1.Focused Then
                     ' A plain Tab moves focus forward one field.
-                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), CByte(&H0), 0, 0) '押す
-                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), CByte(&H0), 2 _
-                    , 0) '離す
+                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), 0, 0, 0) '押す
+                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), 0, KEYEVENTF_KEYUP, 0) '離す
                 End If
                 If txt_PacketAlert2.Focused Then
-                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), CByte(&H0), 0, 0) '押す
-                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), CByte(&H0), 2 _
-                    , 0) '離す
+                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), 0, 0, 0) '押す
+                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), 0, KEYEVENTF_KEYUP, 0) '離す
                 End If
                 If txt_Interval.Focused Then
-                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), CByte(&H0), 0, 0) '押す
-                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), CByte(&H0), 2 _
-                    , 0) '離す
+                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), 0, 0, 0) '押す
+                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), 0, KEYEVENTF_KEYUP, 0) '離す
                 End If
             End If
 
             ' Back on cmb_Plan sends Tab, so focus leaves the combo box.
             If e.KeyCode = System.Windows.Forms.Keys.Back Then
                 If cmb_Plan.Focused Then
-                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), CByte( _
-                    &H0), 0, 0)    '押す
-                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), CByte( _
-                    &H0), 2, 0) '離す
+                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), 0, 0, 0) '押す
+                    Call keybd_event(CByte(System.Windows.Forms.Keys.Tab), 0, KEYEVENTF_KEYUP, 0) '離す
                 End If
             End If
 
