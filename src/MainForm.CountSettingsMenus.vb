@@ -101,14 +101,14 @@ Partial Public Class MainForm
                 ' Non-numeric display text is replaced with 0 before CLng, which would otherwise
                 ' throw and skip the rest of the tick.
                 If Not IsNumeric(txt_ByteMonth1.TextValue.ToString.Trim) Then
-                    txt_ByteMonth1.TextValue = CStr(0)
+                    txt_ByteMonth1.TextValue = "0"
                 End If
                 regkey_data.SetValue("MonthData", (TodayResult + CLng(txt_ByteMonth1.TextValue.ToString.Trim)).ToString) '今月のデータ量
                 If Not IsNumeric(txt_PacketToday.TextValue.ToString.Trim) Then
-                    txt_PacketToday.TextValue = CStr(0)
+                    txt_PacketToday.TextValue = "0"
                 End If
                 If Not IsNumeric(txt_PacketMonth1.TextValue.ToString.Trim) Then
-                    txt_PacketMonth1.TextValue = CStr(0)
+                    txt_PacketMonth1.TextValue = "0"
                 End If
                 regkey_data.SetValue("MonthPacket", (CLng(txt_PacketToday.TextValue.ToString.Trim) + CLng(txt_PacketMonth1.TextValue.ToString.Trim)).ToString) '今月のパケット量
                 ' If either money field is not numeric, the month value is written without today's
@@ -116,7 +116,7 @@ Partial Public Class MainForm
                 If IsNumeric(txt_MoneyToday.TextValue.ToString.Trim) And IsNumeric(txt_MoneyMonth1.TextValue.ToString.Trim) Then
                     regkey_data.SetValue("MonthMoney", (CLng(txt_MoneyToday.TextValue.ToString.Trim) + CLng(txt_MoneyMonth1.TextValue.ToString.Trim)).ToString)
                 Else
-                    regkey_data.SetValue("MonthMoney", txt_MoneyMonth1.TextValue.ToString.ToString.Trim)
+                    regkey_data.SetValue("MonthMoney", txt_MoneyMonth1.TextValue.ToString.Trim)
                 End If
                 ' The key is closed here only when registry mirroring is on. The caller must pass
                 ' an open key on each call.
@@ -167,8 +167,7 @@ Partial Public Class MainForm
     Private Sub MainForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         e.Cancel = True
 
-        Dim ret As Boolean = False
-        ret = ShowWindow(CInt(Me.Handle), 6)
+        ShowWindow(CInt(Me.Handle), 6)
     End Sub
 
 #End Region
@@ -186,9 +185,9 @@ Partial Public Class MainForm
         Try
             cls.Plan_Check = True
             cls.Plan_Select = cmb_Plan.SelectedIndex
-            ' CLng throws on non-digit text. The Validating handlers strip such text, and the
+            ' CInt and CLng throw on non-digit text. The Validating handlers strip such text, and the
             ' exception is caught below.
-            cls.Save_Second = CInt(CLng(txt_Interval.Text))
+            cls.Save_Second = CInt(txt_Interval.Text)
             ' The interval is entered in seconds, and the timer takes milliseconds.
             Timer2.Interval = CInt(txt_Interval.Text) * 1000
             If chk_Alert.Checked Then

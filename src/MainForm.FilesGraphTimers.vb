@@ -91,7 +91,7 @@ Partial Public Class MainForm
 
         Try
             ' Always writes the current month's file, whatever month the passed view came from.
-            FileName = MainClass.GetAssmblyDirecrtory() & "\data\" & Format(Now(), "yyyyMM").ToString & ".dat"
+            FileName = MainClass.GetAssmblyDirecrtory() & "\data\" & Format(Now(), "yyyyMM") & ".dat"
 
             'ファイルの存在判定
             If File.Exists(FileName) = True Then   '正常に動作するファイル
@@ -339,7 +339,6 @@ Partial Public Class MainForm
                 Exit Sub
             End If
 
-            strLabel = ""
             'KB単位に修正
             strLabel = (CInt(Strings.Left(intSum.ToString, 1)) - 1).ToString
             For cnt = 1 To (intSum.ToString.Length - 1)
@@ -354,15 +353,14 @@ Partial Public Class MainForm
             objGrp.DrawLine(intBaseLinePen, intMargin + 1, CInt(Graph_Bottom - (CLng(strLabel) \ intMax)), Graph_Right - 1, CInt(Graph_Bottom - (CLng(strLabel) \ intMax)))
             ' The text y is Graph_Hight - px + 10, which equals Graph_Bottom - px because
             ' Graph_Top is 10. The label therefore sits on its gridline.
-            objGrp.DrawString((FormatNumber(CInt(strLabel), 0, TriState.True, TriState.False, TriState.True)).ToString & " KB", gf, New SolidBrush(Color.Black), intMargin + 5, Graph_Hight - ((CLng(strLabel) \ intMax)) + 10)
+            objGrp.DrawString(FormatNumber(CInt(strLabel), 0, TriState.True, TriState.False, TriState.True) & " KB", gf, New SolidBrush(Color.Black), intMargin + 5, Graph_Hight - ((CLng(strLabel) \ intMax)) + 10)
 
             objGrp.DrawLine(intBaseLinePen, intMargin + 1, CInt(Graph_Bottom - (CLng(strLabel) \ intMax \ 2)), Graph_Right - 1, CInt(Graph_Bottom - (CLng(strLabel) \ intMax \ 2)))
-            objGrp.DrawString((FormatNumber(CInt(strLabel) \ 2, 0, TriState.True, TriState.False, TriState.True)).ToString & " KB", gf, New SolidBrush(Color.Black), intMargin + 5, Graph_Hight - ((CLng(strLabel) \ intMax \ 2)) + 10)
+            objGrp.DrawString(FormatNumber(CInt(strLabel) \ 2, 0, TriState.True, TriState.False, TriState.True) & " KB", gf, New SolidBrush(Color.Black), intMargin + 5, Graph_Hight - ((CLng(strLabel) \ intMax \ 2)) + 10)
 
 
             ' 前々月の分表示
-            For wkPrePreTime = 0 To PrePreMonth.Count - 1 Step wkPrePreTime + 1
-                wkPrePreData = 0
+            For wkPrePreTime = 0 To PrePreMonth.Count - 1
                 ' Bytes \ intMax \ 1024 gives bar height in pixels. For example, 2,048,000 bytes
                 ' at 200 KB/px gives 10 px.
                 wkPrePreData = (CLng(PrePreMonth.Item(wkPrePreTime).Row.Item("receive")) + CLng(PrePreMonth.Item(wkPrePreTime).Row.Item("sent"))) \ intMax \ 1024
@@ -384,8 +382,7 @@ Partial Public Class MainForm
             ' 前月の分表示
             DataFlag = 0
             Point1 = New Point(32 * Graph_Scale + Graph_Left + 1, Graph_Bottom)
-            For wkPreTime = 0 To PreMonth.Count - 1 Step wkPreTime + 1
-                wkPreData = 0
+            For wkPreTime = 0 To PreMonth.Count - 1
                 wkPreData = (CLng(PreMonth.Item(wkPreTime).Row.Item("receive")) + CLng(PreMonth.Item(wkPreTime).Row.Item("sent"))) \ intMax \ 1024
                 DataFlag = DataFlag + wkPreData
                 ' Adding 32 (and 64 for this month) places day 1-31 in its own block. Day 31 of
@@ -405,8 +402,7 @@ Partial Public Class MainForm
             Point1 = New Point(64 * Graph_Scale + Graph_Left + 1, Graph_Bottom)
             ' Only days up to today are plotted for this month.
             NowMonth.RowFilter = "date <= '" & Now().Day.ToString & "'"
-            For wkNowTime = 0 To NowMonth.Count - 1 Step wkNowTime + 1
-                wkNowData = 0
+            For wkNowTime = 0 To NowMonth.Count - 1
                 wkNowData = (CLng(NowMonth.Item(wkNowTime).Row.Item("receive")) + CLng(NowMonth.Item(wkNowTime).Row.Item("sent"))) \ intMax \ 1024
                 DataFlag = DataFlag + wkNowData
                 DrawRect = New Rectangle((CLng(NowMonth.Item(wkNowTime).Row.Item("date")) + 64) * Graph_Scale + Graph_Left + 1, Graph_Bottom - wkNowData, Graph_Scale, wkNowData)
@@ -444,8 +440,7 @@ Partial Public Class MainForm
         Try
             If ConfigFlag = False Then
                 If Me.Visible = True Then
-                    Dim bln As Boolean = False
-                    bln = ShowWindow(CInt(Me.Handle), 6)
+                    ShowWindow(CInt(Me.Handle), 6)
                     ' The timer stops only once the form was visible. While hidden it keeps firing
                     ' and retries.
                     Timer1.Enabled = False

@@ -7,8 +7,7 @@ Public Class warning
     Public Sub New()
         Me.InitializeComponent()
 
-        Dim _assembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-        Dim _an As System.Reflection.AssemblyName = _assembly.GetName()
+        Dim _an As System.Reflection.AssemblyName = System.Reflection.Assembly.GetExecutingAssembly().GetName()
 
         m_Version = _an.Version.Major & "." & _an.Version.Minor & "." & _an.Version.Build & "." & _an.Version.Revision & vbCrLf
         lbl_version.Text = "ver." & m_Version
