@@ -10,10 +10,10 @@ Partial Public Class MainForm
     ' 返り値    :  なし
     ' 機能説明  :  パケット価格計算処理(単体計算) ■ ※0 = 有り 1 = 無し　※
     '***********************************************
-    Private Sub Get_Packet(ByVal Value1 As String, ByVal Value2 As String, ByVal Value3 As String, ByRef sb_Plan As System.Text.StringBuilder)
+    Private Sub Get_Packet(ByVal PacketFrom As String, ByVal PacketTo As String, ByVal Rate As String, ByRef sb_Plan As System.Text.StringBuilder)
 
-        ' Value1 is the tier's first packet, where "0" means the tier starts from zero. Value2 is
-        ' its last packet, where "" means there is no upper bound. Value3 is the price per packet,
+        ' PacketFrom is the tier's first packet, where "0" means the tier starts from zero. PacketTo
+        ' is its last packet, where "" means there is no upper bound. Rate is the price per packet,
         ' where "0" means flat. These checks are exact text matches, so "00" or "0.0" take the
         ' numeric paths. The plan text is appended before any charge is worked out, so it is still
         ' added when a conversion below throws.
@@ -23,205 +23,205 @@ Partial Public Class MainForm
             ' to it. So this tier must run before any other tier of the same plan. The later tiers
             ' convert the existing charge to Long, and that conversion throws when the field is
             ' still empty.
-            If Value1 = "0" Then
+            If PacketFrom = "0" Then
                 ' A flat tier starting from zero only adds its description, and the charge fields
                 ' keep whatever they held.
-                If Value3 = "0" Then
+                If Rate = "0" Then
 
-                    sb_Plan.Append("　" & Value2 & "ﾊﾟｹｯﾄまで定額" & vbCrLf)
+                    sb_Plan.Append("　" & PacketTo & "ﾊﾟｹｯﾄまで定額" & vbCrLf)
 
                 Else
                     ' With no upper bound every packet is charged, so 1,200 packets at 0.2 give
                     ' 240.
-                    If Value2 = "" Then
+                    If PacketTo = "" Then
 
-                        sb_Plan.Append("　" & Value3 & "円/ﾊﾟｹｯﾄ" & vbCrLf)
+                        sb_Plan.Append("　" & Rate & "円/ﾊﾟｹｯﾄ" & vbCrLf)
 
                         ' An empty packet field skips that period and leaves its charge untouched.
-                        ' Non-numeric text in any field or in Value1 to Value3 throws and ends the
-                        ' whole calculation.
+                        ' Non-numeric text in any field or in PacketFrom, PacketTo or Rate throws
+                        ' and ends the whole calculation.
                         If txt_PacketToday.TextValue <> "" Then
-                            txt_MoneyToday.TextValue = CType(txt_PacketToday.TextValue, Long) * CType(Value3, Decimal)
+                            txt_MoneyToday.TextValue = CType(txt_PacketToday.TextValue, Long) * CType(Rate, Decimal)
                         End If
                         If txt_PacketMonth1.TextValue <> "" Then
-                            txt_MoneyMonth1.TextValue = CType(txt_PacketMonth1.TextValue, Long) * CType(Value3, Decimal)
+                            txt_MoneyMonth1.TextValue = CType(txt_PacketMonth1.TextValue, Long) * CType(Rate, Decimal)
                         End If
                         If txt_PacketMonth2.TextValue <> "" Then
-                            txt_MoneyMonth2.TextValue = CType(txt_PacketMonth2.TextValue, Long) * CType(Value3, Decimal)
+                            txt_MoneyMonth2.TextValue = CType(txt_PacketMonth2.TextValue, Long) * CType(Rate, Decimal)
                         End If
                         If txt_PacketMonth3.TextValue <> "" Then
-                            txt_MoneyMonth3.TextValue = CType(txt_PacketMonth3.TextValue, Long) * CType(Value3, Decimal)
+                            txt_MoneyMonth3.TextValue = CType(txt_PacketMonth3.TextValue, Long) * CType(Rate, Decimal)
                         End If
 
                     Else
 
-                        sb_Plan.Append("　" & Value2 & "ﾊﾟｹｯﾄまで" & Value3 & "円/ﾊﾟｹｯﾄ" & vbCrLf)
+                        sb_Plan.Append("　" & PacketTo & "ﾊﾟｹｯﾄまで" & Rate & "円/ﾊﾟｹｯﾄ" & vbCrLf)
 
                         If txt_PacketToday.TextValue <> "" Then
-                            ' Usage is capped at Value2, and the cap is inclusive. For example,
-                            ' with Value2 = 10000 and Value3 = 0.05, 8,000 packets give 400 and
+                            ' Usage is capped at PacketTo, and the cap is inclusive. For example,
+                            ' with PacketTo = 10000 and Rate = 0.05, 8,000 packets give 400 and
                             ' 15,000 packets give 500.
-                            If CType(Value2, Long) >= CType(txt_PacketToday.TextValue, Long) Then
-                                txt_MoneyToday.TextValue = CType(txt_PacketToday.TextValue, Long) * CType(Value3, Decimal)
+                            If CType(PacketTo, Long) >= CType(txt_PacketToday.TextValue, Long) Then
+                                txt_MoneyToday.TextValue = CType(txt_PacketToday.TextValue, Long) * CType(Rate, Decimal)
                             Else
-                                txt_MoneyToday.TextValue = CType(Value2, Long) * CType(Value3, Decimal)
+                                txt_MoneyToday.TextValue = CType(PacketTo, Long) * CType(Rate, Decimal)
                             End If
                         End If
                         If txt_PacketMonth1.TextValue <> "" Then
-                            If CType(Value2, Long) >= CType(txt_PacketMonth1.TextValue, Long) Then
-                                txt_MoneyMonth1.TextValue = CType(txt_PacketMonth1.TextValue, Long) * CType(Value3, Decimal)
+                            If CType(PacketTo, Long) >= CType(txt_PacketMonth1.TextValue, Long) Then
+                                txt_MoneyMonth1.TextValue = CType(txt_PacketMonth1.TextValue, Long) * CType(Rate, Decimal)
                             Else
-                                txt_MoneyMonth1.TextValue = CType(Value2, Long) * CType(Value3, Decimal)
+                                txt_MoneyMonth1.TextValue = CType(PacketTo, Long) * CType(Rate, Decimal)
                             End If
                         End If
                         If txt_PacketMonth2.TextValue <> "" Then
-                            If CType(Value2, Long) >= CType(txt_PacketMonth2.TextValue, Long) Then
-                                txt_MoneyMonth2.TextValue = CType(txt_PacketMonth2.TextValue, Long) * CType(Value3, Decimal)
+                            If CType(PacketTo, Long) >= CType(txt_PacketMonth2.TextValue, Long) Then
+                                txt_MoneyMonth2.TextValue = CType(txt_PacketMonth2.TextValue, Long) * CType(Rate, Decimal)
                             Else
-                                txt_MoneyMonth2.TextValue = CType(Value2, Long) * CType(Value3, Decimal)
+                                txt_MoneyMonth2.TextValue = CType(PacketTo, Long) * CType(Rate, Decimal)
                             End If
                         End If
                         If txt_PacketMonth3.TextValue <> "" Then
-                            If CType(Value2, Long) >= CType(txt_PacketMonth3.TextValue, Long) Then
-                                txt_MoneyMonth3.TextValue = CType(txt_PacketMonth3.TextValue, Long) * CType(Value3, Decimal)
+                            If CType(PacketTo, Long) >= CType(txt_PacketMonth3.TextValue, Long) Then
+                                txt_MoneyMonth3.TextValue = CType(txt_PacketMonth3.TextValue, Long) * CType(Rate, Decimal)
                             Else
-                                txt_MoneyMonth3.TextValue = CType(Value2, Long) * CType(Value3, Decimal)
+                                txt_MoneyMonth3.TextValue = CType(PacketTo, Long) * CType(Rate, Decimal)
                             End If
                         End If
 
                     End If
                 End If
             Else
-                If Value3 = "0" Then
-                    If Value2 = "" Then
+                If Rate = "0" Then
+                    If PacketTo = "" Then
 
-                        sb_Plan.Append("　" & Value1 & "ﾊﾟｹｯﾄ以上は定額" & vbCrLf)
+                        sb_Plan.Append("　" & PacketFrom & "ﾊﾟｹｯﾄ以上は定額" & vbCrLf)
 
-                        ' Once a period reaches Value1, its charge becomes the text 定額超過 instead
+                        ' Once a period reaches PacketFrom, its charge becomes the text 定額超過 instead
                         ' of a number. A tier run after this one would throw when it converts that
                         ' text to Long, so this must be the last tier applied for the plan.
                         If txt_PacketToday.TextValue <> "" Then
-                            If CType(Value1, Long) <= CType(txt_PacketToday.TextValue, Long) Then
+                            If CType(PacketFrom, Long) <= CType(txt_PacketToday.TextValue, Long) Then
                                 txt_MoneyToday.TextValue = "定額超過"
                             End If
                         End If
                         If txt_PacketMonth1.TextValue <> "" Then
-                            If CType(Value1, Long) <= CType(txt_PacketMonth1.TextValue, Long) Then
+                            If CType(PacketFrom, Long) <= CType(txt_PacketMonth1.TextValue, Long) Then
                                 txt_MoneyMonth1.TextValue = "定額超過"
                             End If
                         End If
                         If txt_PacketMonth2.TextValue <> "" Then
-                            If CType(Value1, Long) <= CType(txt_PacketMonth2.TextValue, Long) Then
+                            If CType(PacketFrom, Long) <= CType(txt_PacketMonth2.TextValue, Long) Then
                                 txt_MoneyMonth2.TextValue = "定額超過"
                             End If
                         End If
                         If txt_PacketMonth3.TextValue <> "" Then
-                            If CType(Value1, Long) <= CType(txt_PacketMonth3.TextValue, Long) Then
+                            If CType(PacketFrom, Long) <= CType(txt_PacketMonth3.TextValue, Long) Then
                                 txt_MoneyMonth3.TextValue = "定額超過"
                             End If
                         End If
 
                     Else
 
-                        sb_Plan.Append("　" & Value1 & "ﾊﾟｹｯﾄ～" & Value2 & "ﾊﾟｹｯﾄまで定額" & vbCrLf)
+                        sb_Plan.Append("　" & PacketFrom & "ﾊﾟｹｯﾄ～" & PacketTo & "ﾊﾟｹｯﾄまで定額" & vbCrLf)
 
                         If txt_PacketToday.TextValue <> "" Then
-                            If CType(Value2, Long) <= CType(txt_PacketToday.TextValue, Long) Then
-                                txt_MoneyToday.TextValue = CType(txt_MoneyToday.TextValue, Long) + ((CType(Value2, Long) - CType(Value1, Long)) * CType(Value3, Decimal))
-                            ElseIf CType(Value1, Long) <= CType(txt_PacketToday.TextValue, Long) And CType(Value2, Long) >= CType(txt_PacketToday.TextValue, Long) Then
-                                txt_MoneyToday.TextValue = CType(txt_MoneyToday.TextValue, Long) + ((CType(txt_PacketToday.TextValue, Long) - CType(Value1, Long)) * CType(Value3, Decimal))
+                            If CType(PacketTo, Long) <= CType(txt_PacketToday.TextValue, Long) Then
+                                txt_MoneyToday.TextValue = CType(txt_MoneyToday.TextValue, Long) + ((CType(PacketTo, Long) - CType(PacketFrom, Long)) * CType(Rate, Decimal))
+                            ElseIf CType(PacketFrom, Long) <= CType(txt_PacketToday.TextValue, Long) And CType(PacketTo, Long) >= CType(txt_PacketToday.TextValue, Long) Then
+                                txt_MoneyToday.TextValue = CType(txt_MoneyToday.TextValue, Long) + ((CType(txt_PacketToday.TextValue, Long) - CType(PacketFrom, Long)) * CType(Rate, Decimal))
                             End If
                         End If
                         If txt_PacketMonth1.TextValue <> "" Then
-                            If CType(Value2, Long) <= CType(txt_PacketMonth1.TextValue, Long) Then
-                                txt_MoneyMonth1.TextValue = CType(txt_MoneyMonth1.TextValue, Long) + ((CType(Value2, Long) - CType(Value1, Long)) * CType(Value3, Decimal))
-                            ElseIf CType(Value1, Long) <= CType(txt_PacketMonth1.TextValue, Long) And CType(Value2, Long) >= CType(txt_PacketMonth1.TextValue, Long) Then
-                                txt_MoneyMonth1.TextValue = CType(txt_MoneyMonth1.TextValue, Long) + ((CType(txt_PacketMonth1.TextValue, Long) - CType(Value1, Long)) * CType(Value3, Decimal))
+                            If CType(PacketTo, Long) <= CType(txt_PacketMonth1.TextValue, Long) Then
+                                txt_MoneyMonth1.TextValue = CType(txt_MoneyMonth1.TextValue, Long) + ((CType(PacketTo, Long) - CType(PacketFrom, Long)) * CType(Rate, Decimal))
+                            ElseIf CType(PacketFrom, Long) <= CType(txt_PacketMonth1.TextValue, Long) And CType(PacketTo, Long) >= CType(txt_PacketMonth1.TextValue, Long) Then
+                                txt_MoneyMonth1.TextValue = CType(txt_MoneyMonth1.TextValue, Long) + ((CType(txt_PacketMonth1.TextValue, Long) - CType(PacketFrom, Long)) * CType(Rate, Decimal))
                             End If
                         End If
                         If txt_PacketMonth2.TextValue <> "" Then
-                            If CType(Value2, Long) <= CType(txt_PacketMonth2.TextValue, Long) Then
-                                txt_MoneyMonth2.TextValue = CType(txt_MoneyMonth2.TextValue, Long) + ((CType(Value2, Long) - CType(Value1, Long)) * CType(Value3, Decimal))
-                            ElseIf CType(Value1, Long) <= CType(txt_PacketMonth2.TextValue, Long) And CType(Value2, Long) >= CType(txt_PacketMonth2.TextValue, Long) Then
-                                txt_MoneyMonth2.TextValue = CType(txt_MoneyMonth2.TextValue, Long) + ((CType(txt_PacketMonth2.TextValue, Long) - CType(Value1, Long)) * CType(Value3, Decimal))
+                            If CType(PacketTo, Long) <= CType(txt_PacketMonth2.TextValue, Long) Then
+                                txt_MoneyMonth2.TextValue = CType(txt_MoneyMonth2.TextValue, Long) + ((CType(PacketTo, Long) - CType(PacketFrom, Long)) * CType(Rate, Decimal))
+                            ElseIf CType(PacketFrom, Long) <= CType(txt_PacketMonth2.TextValue, Long) And CType(PacketTo, Long) >= CType(txt_PacketMonth2.TextValue, Long) Then
+                                txt_MoneyMonth2.TextValue = CType(txt_MoneyMonth2.TextValue, Long) + ((CType(txt_PacketMonth2.TextValue, Long) - CType(PacketFrom, Long)) * CType(Rate, Decimal))
                             End If
                         End If
                         If txt_PacketMonth3.TextValue <> "" Then
-                            If CType(Value2, Long) <= CType(txt_PacketMonth3.TextValue, Long) Then
-                                txt_MoneyMonth3.TextValue = CType(txt_MoneyMonth3.TextValue, Long) + ((CType(Value2, Long) - CType(Value1, Long)) * CType(Value3, Decimal))
-                            ElseIf CType(Value1, Long) <= CType(txt_PacketMonth3.TextValue, Long) And CType(Value2, Long) >= CType(txt_PacketMonth3.TextValue, Long) Then
-                                txt_MoneyMonth3.TextValue = CType(txt_MoneyMonth3.TextValue, Long) + ((CType(txt_PacketMonth3.TextValue, Long) - CType(Value1, Long)) * CType(Value3, Decimal))
+                            If CType(PacketTo, Long) <= CType(txt_PacketMonth3.TextValue, Long) Then
+                                txt_MoneyMonth3.TextValue = CType(txt_MoneyMonth3.TextValue, Long) + ((CType(PacketTo, Long) - CType(PacketFrom, Long)) * CType(Rate, Decimal))
+                            ElseIf CType(PacketFrom, Long) <= CType(txt_PacketMonth3.TextValue, Long) And CType(PacketTo, Long) >= CType(txt_PacketMonth3.TextValue, Long) Then
+                                txt_MoneyMonth3.TextValue = CType(txt_MoneyMonth3.TextValue, Long) + ((CType(txt_PacketMonth3.TextValue, Long) - CType(PacketFrom, Long)) * CType(Rate, Decimal))
                             End If
                         End If
 
                     End If
                 Else
-                    If Value2 = "" Then
+                    If PacketTo = "" Then
 
-                        sb_Plan.Append("　" & Value1 & "ﾊﾟｹｯﾄ以上は" & Value3 & "円/ﾊﾟｹｯﾄ" & vbCrLf)
+                        sb_Plan.Append("　" & PacketFrom & "ﾊﾟｹｯﾄ以上は" & Rate & "円/ﾊﾟｹｯﾄ" & vbCrLf)
 
-                        ' Only the packets beyond Value1 are charged and added to the total. For
-                        ' example, Value1 = 1000, Value3 = 0.1 and 1,500 packets add 50.
+                        ' Only the packets beyond PacketFrom are charged and added to the total. For
+                        ' example, PacketFrom = 1000, Rate = 0.1 and 1,500 packets add 50.
                         If txt_PacketToday.TextValue <> "" Then
-                            If CType(Value1, Long) <= CType(txt_PacketToday.TextValue, Long) Then
+                            If CType(PacketFrom, Long) <= CType(txt_PacketToday.TextValue, Long) Then
                                 ' The running total is converted to Long before the new amount is
                                 ' added. A fractional charge carried over from an earlier tier is
                                 ' therefore rounded to a whole number here, while the amount added
                                 ' keeps its fraction.
-                                txt_MoneyToday.TextValue = CType(txt_MoneyToday.TextValue, Long) + ((CType(txt_PacketToday.TextValue, Long) - CType(Value1, Long)) * CType(Value3, Decimal))
+                                txt_MoneyToday.TextValue = CType(txt_MoneyToday.TextValue, Long) + ((CType(txt_PacketToday.TextValue, Long) - CType(PacketFrom, Long)) * CType(Rate, Decimal))
                             End If
                         End If
                         If txt_PacketMonth1.TextValue <> "" Then
-                            If CType(Value1, Long) <= CType(txt_PacketMonth1.TextValue, Long) Then
-                                txt_MoneyMonth1.TextValue = CType(txt_MoneyMonth1.TextValue, Long) + ((CType(txt_PacketMonth1.TextValue, Long) - CType(Value1, Long)) * CType(Value3, Decimal))
+                            If CType(PacketFrom, Long) <= CType(txt_PacketMonth1.TextValue, Long) Then
+                                txt_MoneyMonth1.TextValue = CType(txt_MoneyMonth1.TextValue, Long) + ((CType(txt_PacketMonth1.TextValue, Long) - CType(PacketFrom, Long)) * CType(Rate, Decimal))
                             End If
                         End If
                         If txt_PacketMonth2.TextValue <> "" Then
-                            If CType(Value1, Long) <= CType(txt_PacketMonth2.TextValue, Long) Then
-                                txt_MoneyMonth2.TextValue = CType(txt_MoneyMonth2.TextValue, Long) + ((CType(txt_PacketMonth2.TextValue, Long) - CType(Value1, Long)) * CType(Value3, Decimal))
+                            If CType(PacketFrom, Long) <= CType(txt_PacketMonth2.TextValue, Long) Then
+                                txt_MoneyMonth2.TextValue = CType(txt_MoneyMonth2.TextValue, Long) + ((CType(txt_PacketMonth2.TextValue, Long) - CType(PacketFrom, Long)) * CType(Rate, Decimal))
                             End If
                         End If
                         If txt_PacketMonth3.TextValue <> "" Then
-                            If CType(Value1, Long) <= CType(txt_PacketMonth3.TextValue, Long) Then
-                                txt_MoneyMonth3.TextValue = CType(txt_MoneyMonth3.TextValue, Long) + ((CType(txt_PacketMonth3.TextValue, Long) - CType(Value1, Long)) * CType(Value3, Decimal))
+                            If CType(PacketFrom, Long) <= CType(txt_PacketMonth3.TextValue, Long) Then
+                                txt_MoneyMonth3.TextValue = CType(txt_MoneyMonth3.TextValue, Long) + ((CType(txt_PacketMonth3.TextValue, Long) - CType(PacketFrom, Long)) * CType(Rate, Decimal))
                             End If
                         End If
 
                     Else
 
-                        sb_Plan.Append("　" & Value1 & "ﾊﾟｹｯﾄ～" & Value2 & "ﾊﾟｹｯﾄまで" & Value3 & "円/ﾊﾟｹｯﾄ" & vbCrLf)
+                        sb_Plan.Append("　" & PacketFrom & "ﾊﾟｹｯﾄ～" & PacketTo & "ﾊﾟｹｯﾄまで" & Rate & "円/ﾊﾟｹｯﾄ" & vbCrLf)
 
                         If txt_PacketToday.TextValue <> "" Then
-                            ' A period inside the tier pays for the packets past Value1, and a
-                            ' period past Value2 pays for the whole span. For example, with Value1
-                            ' = 1000, Value2 = 5000 and Value3 = 0.2, 3,000 packets add 400 and
-                            ' 8,000 packets add 800. A count equal to Value2 passes the first test
-                            ' and gives the same amount the second test would.
-                            If CType(Value1, Long) <= CType(txt_PacketToday.TextValue, Long) And CType(Value2, Long) >= CType(txt_PacketToday.TextValue, Long) Then
-                                txt_MoneyToday.TextValue = CType(txt_MoneyToday.TextValue, Long) + ((CType(txt_PacketToday.TextValue, Long) - CType(Value1, Long)) * CType(Value3, Decimal))
-                            ElseIf CType(Value2, Long) <= CType(txt_PacketToday.TextValue, Long) Then
-                                txt_MoneyToday.TextValue = CType(txt_MoneyToday.TextValue, Long) + ((CType(Value2, Long) - CType(Value1, Long)) * CType(Value3, Decimal))
+                            ' A period inside the tier pays for the packets past PacketFrom, and a
+                            ' period past PacketTo pays for the whole span. For example, with
+                            ' PacketFrom = 1000, PacketTo = 5000 and Rate = 0.2, 3,000 packets add
+                            ' 400 and 8,000 packets add 800. A count equal to PacketTo passes the
+                            ' first test and gives the same amount the second test would.
+                            If CType(PacketFrom, Long) <= CType(txt_PacketToday.TextValue, Long) And CType(PacketTo, Long) >= CType(txt_PacketToday.TextValue, Long) Then
+                                txt_MoneyToday.TextValue = CType(txt_MoneyToday.TextValue, Long) + ((CType(txt_PacketToday.TextValue, Long) - CType(PacketFrom, Long)) * CType(Rate, Decimal))
+                            ElseIf CType(PacketTo, Long) <= CType(txt_PacketToday.TextValue, Long) Then
+                                txt_MoneyToday.TextValue = CType(txt_MoneyToday.TextValue, Long) + ((CType(PacketTo, Long) - CType(PacketFrom, Long)) * CType(Rate, Decimal))
                             End If
                         End If
                         If txt_PacketMonth1.TextValue <> "" Then
-                            If CType(Value1, Long) <= CType(txt_PacketMonth1.TextValue, Long) And CType(Value2, Long) >= CType(txt_PacketMonth1.TextValue, Long) Then
-                                txt_MoneyMonth1.TextValue = CType(txt_MoneyMonth1.TextValue, Long) + ((CType(txt_PacketMonth1.TextValue, Long) - CType(Value1, Long)) * CType(Value3, Decimal))
-                            ElseIf CType(Value2, Long) <= CType(txt_PacketMonth1.TextValue, Long) Then
-                                txt_MoneyMonth1.TextValue = CType(txt_MoneyMonth1.TextValue, Long) + ((CType(Value2, Long) - CType(Value1, Long)) * CType(Value3, Decimal))
+                            If CType(PacketFrom, Long) <= CType(txt_PacketMonth1.TextValue, Long) And CType(PacketTo, Long) >= CType(txt_PacketMonth1.TextValue, Long) Then
+                                txt_MoneyMonth1.TextValue = CType(txt_MoneyMonth1.TextValue, Long) + ((CType(txt_PacketMonth1.TextValue, Long) - CType(PacketFrom, Long)) * CType(Rate, Decimal))
+                            ElseIf CType(PacketTo, Long) <= CType(txt_PacketMonth1.TextValue, Long) Then
+                                txt_MoneyMonth1.TextValue = CType(txt_MoneyMonth1.TextValue, Long) + ((CType(PacketTo, Long) - CType(PacketFrom, Long)) * CType(Rate, Decimal))
                             End If
                         End If
                         If txt_PacketMonth2.TextValue <> "" Then
-                            If CType(Value1, Long) <= CType(txt_PacketMonth2.TextValue, Long) And CType(Value2, Long) >= CType(txt_PacketMonth2.TextValue, Long) Then
-                                txt_MoneyMonth2.TextValue = CType(txt_MoneyMonth2.TextValue, Long) + ((CType(txt_PacketMonth2.TextValue, Long) - CType(Value1, Long)) * CType(Value3, Decimal))
-                            ElseIf CType(Value2, Long) <= CType(txt_PacketMonth2.TextValue, Long) Then
-                                txt_MoneyMonth2.TextValue = CType(txt_MoneyMonth2.TextValue, Long) + ((CType(Value2, Long) - CType(Value1, Long)) * CType(Value3, Decimal))
+                            If CType(PacketFrom, Long) <= CType(txt_PacketMonth2.TextValue, Long) And CType(PacketTo, Long) >= CType(txt_PacketMonth2.TextValue, Long) Then
+                                txt_MoneyMonth2.TextValue = CType(txt_MoneyMonth2.TextValue, Long) + ((CType(txt_PacketMonth2.TextValue, Long) - CType(PacketFrom, Long)) * CType(Rate, Decimal))
+                            ElseIf CType(PacketTo, Long) <= CType(txt_PacketMonth2.TextValue, Long) Then
+                                txt_MoneyMonth2.TextValue = CType(txt_MoneyMonth2.TextValue, Long) + ((CType(PacketTo, Long) - CType(PacketFrom, Long)) * CType(Rate, Decimal))
                             End If
                         End If
                         If txt_PacketMonth3.TextValue <> "" Then
-                            If CType(Value1, Long) <= CType(txt_PacketMonth3.TextValue, Long) And CType(Value2, Long) >= CType(txt_PacketMonth3.TextValue, Long) Then
-                                txt_MoneyMonth3.TextValue = CType(txt_MoneyMonth3.TextValue, Long) + ((CType(txt_PacketMonth3.TextValue, Long) - CType(Value1, Long)) * CType(Value3, Decimal))
-                            ElseIf CType(Value2, Long) <= CType(txt_PacketMonth3.TextValue, Long) Then
-                                txt_MoneyMonth3.TextValue = CType(txt_MoneyMonth3.TextValue, Long) + ((CType(Value2, Long) - CType(Value1, Long)) * CType(Value3, Decimal))
+                            If CType(PacketFrom, Long) <= CType(txt_PacketMonth3.TextValue, Long) And CType(PacketTo, Long) >= CType(txt_PacketMonth3.TextValue, Long) Then
+                                txt_MoneyMonth3.TextValue = CType(txt_MoneyMonth3.TextValue, Long) + ((CType(txt_PacketMonth3.TextValue, Long) - CType(PacketFrom, Long)) * CType(Rate, Decimal))
+                            ElseIf CType(PacketTo, Long) <= CType(txt_PacketMonth3.TextValue, Long) Then
+                                txt_MoneyMonth3.TextValue = CType(txt_MoneyMonth3.TextValue, Long) + ((CType(PacketTo, Long) - CType(PacketFrom, Long)) * CType(Rate, Decimal))
                             End If
                         End If
 
