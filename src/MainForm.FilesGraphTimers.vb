@@ -143,10 +143,10 @@ Partial Public Class MainForm
 
     Private Sub GraphDrow()
         '色の設定
-        Dim intStringColor As Color = Color.Black '文字
+        Dim StringColor As Color = Color.Black '文字
 
-        Dim intSolidColor As Color = Color.LightYellow '塗りつぶし
-        Dim intBackLineColor As Color = Color.LightGray         '背景
+        Dim SolidColor As Color = Color.LightYellow '塗りつぶし
+        Dim BackLineColor As Color = Color.LightGray         '背景
 
         Dim objGrp As Graphics = Nothing
 
@@ -159,12 +159,12 @@ Partial Public Class MainForm
         objMsgFont.Height = 12
         Dim gf As Font = New Font(objMsgFont.FaceName, objMsgFont.Height, GraphicsUnit.Pixel)
 
-        Dim intSiz2Pen As New Pen(intStringColor, 1)
-        Dim intSiz3Pen As New Pen(intStringColor, 2)
-        Dim intImprovPen As New Pen(Color.Red, 1)
+        Dim ThinPen As New Pen(StringColor, 1)
+        Dim ThickPen As New Pen(StringColor, 2)
+        Dim RunningTotalPen As New Pen(Color.Red, 1)
 
-        Dim intBaseLinePen As New Pen(intBackLineColor, 1)
-        Dim intMax As Long
+        Dim BackLinePen As New Pen(BackLineColor, 1)
+        Dim intKBPerPixel As Long
 
         Dim cnt As Integer
         Dim intMargin As Integer = 10
@@ -176,7 +176,7 @@ Partial Public Class MainForm
 
         Dim strLabel As String
         Dim Point1 As Point
-        Dim intSolidBrush As SolidBrush
+        Dim FillBrush As SolidBrush
 
         ' 前々月データ
         Dim wkPrePreData As Int64
@@ -263,7 +263,7 @@ Partial Public Class MainForm
 
         Graph_Right = Graph_Width + Graph_Left
 
-        Dim DataFlag As Int64 = 0
+        Dim RunningTotal As Int64 = 0
 
         Try
             'サイズに応じて固定をずらせるように
@@ -277,15 +277,15 @@ Partial Public Class MainForm
 
             objGrp.Clear(Color.Transparent)
 
-            objGrp.DrawRectangle(intSiz3Pen, Graph_Left, Graph_Top, Graph_Width, Graph_Hight)
+            objGrp.DrawRectangle(ThickPen, Graph_Left, Graph_Top, Graph_Width, Graph_Hight)
 
             ' Month labels sit near slots 15, 45 and 75, inside each 32-slot block. The tick lines
             ' at 32 and 64 mark the block borders.
             objGrp.DrawString(Now.AddMonths(-2).Month.ToString & "月", gf, New SolidBrush(Color.Black), Graph_Scale * 15 + Graph_Left + 1, Graph_Bottom + 10)
             objGrp.DrawString(Now.AddMonths(-1).Month.ToString & "月", gf, New SolidBrush(Color.Black), Graph_Scale * 45 + Graph_Left + 1, Graph_Bottom + 10)
             objGrp.DrawString(Now.AddMonths(0).Month.ToString & "月", gf, New SolidBrush(Color.Black), Graph_Scale * 75 + Graph_Left + 1, Graph_Bottom + 10)
-            objGrp.DrawLine(intSiz2Pen, Graph_Scale * 32 + Graph_Left + 1, Graph_Bottom, Graph_Scale * 32 + Graph_Left + 1, Graph_Bottom + 10)
-            objGrp.DrawLine(intSiz2Pen, Graph_Scale * 64 + Graph_Left + 1, Graph_Bottom, Graph_Scale * 64 + Graph_Left + 1, Graph_Bottom + 10)
+            objGrp.DrawLine(ThinPen, Graph_Scale * 32 + Graph_Left + 1, Graph_Bottom, Graph_Scale * 32 + Graph_Left + 1, Graph_Bottom + 10)
+            objGrp.DrawLine(ThinPen, Graph_Scale * 64 + Graph_Left + 1, Graph_Bottom, Graph_Scale * 64 + Graph_Left + 1, Graph_Bottom + 10)
 
             ' MAX設定各月のサム比較して大きい数字の月をセット
             '  KB単位
@@ -326,16 +326,15 @@ Partial Public Class MainForm
                 End If
             End If
 
-            ' intMax is KB per pixel of bar height. For example, a largest month of 30,000 KB over
-            ' a 150 px frame gives 200 KB per pixel. Below Graph_Hight KB it is 0, and only the
-            ' frame and month labels are drawn.
-            intMax = intSum \ Graph_Hight
-            If intMax = 0 Then
+            ' A largest month of 30,000 KB over a 150 px frame gives 200 KB per pixel of bar
+            ' height. Below Graph_Hight KB it is 0, and only the frame and month labels are drawn.
+            intKBPerPixel = intSum \ Graph_Hight
+            If intKBPerPixel = 0 Then
                 objGrp.Dispose()
                 gf.Dispose()
-                intSiz2Pen.Dispose()
-                intSiz3Pen.Dispose()
-                intImprovPen.Dispose()
+                ThinPen.Dispose()
+                ThickPen.Dispose()
+                RunningTotalPen.Dispose()
                 Exit Sub
             End If
 
@@ -350,69 +349,69 @@ Partial Public Class MainForm
 
             Point1 = New Point(intMargin + 1, Graph_Bottom)
 
-            objGrp.DrawLine(intBaseLinePen, intMargin + 1, CInt(Graph_Bottom - (CLng(strLabel) \ intMax)), Graph_Right - 1, CInt(Graph_Bottom - (CLng(strLabel) \ intMax)))
+            objGrp.DrawLine(BackLinePen, intMargin + 1, CInt(Graph_Bottom - (CLng(strLabel) \ intKBPerPixel)), Graph_Right - 1, CInt(Graph_Bottom - (CLng(strLabel) \ intKBPerPixel)))
             ' The text y is Graph_Hight - px + 10, which equals Graph_Bottom - px because
             ' Graph_Top is 10. The label therefore sits on its gridline.
-            objGrp.DrawString(FormatNumber(CInt(strLabel), 0, TriState.True, TriState.False, TriState.True) & " KB", gf, New SolidBrush(Color.Black), intMargin + 5, Graph_Hight - ((CLng(strLabel) \ intMax)) + 10)
+            objGrp.DrawString(FormatNumber(CInt(strLabel), 0, TriState.True, TriState.False, TriState.True) & " KB", gf, New SolidBrush(Color.Black), intMargin + 5, Graph_Hight - ((CLng(strLabel) \ intKBPerPixel)) + 10)
 
-            objGrp.DrawLine(intBaseLinePen, intMargin + 1, CInt(Graph_Bottom - (CLng(strLabel) \ intMax \ 2)), Graph_Right - 1, CInt(Graph_Bottom - (CLng(strLabel) \ intMax \ 2)))
-            objGrp.DrawString(FormatNumber(CInt(strLabel) \ 2, 0, TriState.True, TriState.False, TriState.True) & " KB", gf, New SolidBrush(Color.Black), intMargin + 5, Graph_Hight - ((CLng(strLabel) \ intMax \ 2)) + 10)
+            objGrp.DrawLine(BackLinePen, intMargin + 1, CInt(Graph_Bottom - (CLng(strLabel) \ intKBPerPixel \ 2)), Graph_Right - 1, CInt(Graph_Bottom - (CLng(strLabel) \ intKBPerPixel \ 2)))
+            objGrp.DrawString(FormatNumber(CInt(strLabel) \ 2, 0, TriState.True, TriState.False, TriState.True) & " KB", gf, New SolidBrush(Color.Black), intMargin + 5, Graph_Hight - ((CLng(strLabel) \ intKBPerPixel \ 2)) + 10)
 
 
             ' 前々月の分表示
             For wkPrePreTime = 0 To PrePreMonth.Count - 1
-                ' Bytes \ intMax \ 1024 gives bar height in pixels. For example, 2,048,000 bytes
+                ' Bytes \ intKBPerPixel \ 1024 gives bar height in pixels: 2,048,000 bytes
                 ' at 200 KB/px gives 10 px.
-                wkPrePreData = (CLng(PrePreMonth.Item(wkPrePreTime).Row.Item("receive")) + CLng(PrePreMonth.Item(wkPrePreTime).Row.Item("sent"))) \ intMax \ 1024
-                ' DataFlag is the month's running pixel total for the red line. It is reset, and
+                wkPrePreData = (CLng(PrePreMonth.Item(wkPrePreTime).Row.Item("receive")) + CLng(PrePreMonth.Item(wkPrePreTime).Row.Item("sent"))) \ intKBPerPixel \ 1024
+                ' The month's running pixel total draws the red line. It is reset, and
                 ' Point1 is moved to the block's start, at each new month.
-                DataFlag = DataFlag + wkPrePreData
+                RunningTotal = RunningTotal + wkPrePreData
                 DrawRect = New Rectangle(CLng(PrePreMonth.Item(wkPrePreTime).Row.Item("date")) * Graph_Scale + Graph_Left + 1, Graph_Bottom - wkPrePreData, Graph_Scale, wkPrePreData)
-                intSolidBrush = New SolidBrush(intSolidColor)
-                objGrp.FillRectangle(intSolidBrush, DrawRect)
-                objGrp.DrawRectangle(intSiz2Pen, DrawRect)
+                FillBrush = New SolidBrush(SolidColor)
+                objGrp.FillRectangle(FillBrush, DrawRect)
+                objGrp.DrawRectangle(ThinPen, DrawRect)
                 ' The running line joins points in view order. It relies on rows being in date
                 ' order, which packet_save writes.
-                wkPrePrePoint = New System.Drawing.Point() {Point1, New Point(CLng(PrePreMonth.Item(wkPrePreTime).Row.Item("date")) * Graph_Scale + Graph_Left + 1, Graph_Bottom - DataFlag)}
+                wkPrePrePoint = New System.Drawing.Point() {Point1, New Point(CLng(PrePreMonth.Item(wkPrePreTime).Row.Item("date")) * Graph_Scale + Graph_Left + 1, Graph_Bottom - RunningTotal)}
 
-                objGrp.DrawLines(intImprovPen, wkPrePrePoint)
-                Point1 = New Point(CLng(PrePreMonth.Item(wkPrePreTime).Row.Item("date")) * Graph_Scale + Graph_Left + 1, Graph_Bottom - DataFlag)
+                objGrp.DrawLines(RunningTotalPen, wkPrePrePoint)
+                Point1 = New Point(CLng(PrePreMonth.Item(wkPrePreTime).Row.Item("date")) * Graph_Scale + Graph_Left + 1, Graph_Bottom - RunningTotal)
             Next
 
             ' 前月の分表示
-            DataFlag = 0
+            RunningTotal = 0
             Point1 = New Point(32 * Graph_Scale + Graph_Left + 1, Graph_Bottom)
             For wkPreTime = 0 To PreMonth.Count - 1
-                wkPreData = (CLng(PreMonth.Item(wkPreTime).Row.Item("receive")) + CLng(PreMonth.Item(wkPreTime).Row.Item("sent"))) \ intMax \ 1024
-                DataFlag = DataFlag + wkPreData
+                wkPreData = (CLng(PreMonth.Item(wkPreTime).Row.Item("receive")) + CLng(PreMonth.Item(wkPreTime).Row.Item("sent"))) \ intKBPerPixel \ 1024
+                RunningTotal = RunningTotal + wkPreData
                 ' Adding 32 (and 64 for this month) places day 1-31 in its own block. Day 31 of
                 ' this month lands in slot 95, the last of 96.
                 DrawRect = New Rectangle((CLng(PreMonth.Item(wkPreTime).Row.Item("date")) + 32) * Graph_Scale + Graph_Left + 1, Graph_Bottom - wkPreData, Graph_Scale, wkPreData)
-                intSolidBrush = New SolidBrush(intSolidColor)
-                objGrp.FillRectangle(intSolidBrush, DrawRect)
-                objGrp.DrawRectangle(intSiz2Pen, DrawRect)
-                wkPrePoint = New System.Drawing.Point() {Point1, New Point((CLng(PreMonth.Item(wkPreTime).Row.Item("date")) + 32) * Graph_Scale + Graph_Left + 1, Graph_Bottom - DataFlag)}
+                FillBrush = New SolidBrush(SolidColor)
+                objGrp.FillRectangle(FillBrush, DrawRect)
+                objGrp.DrawRectangle(ThinPen, DrawRect)
+                wkPrePoint = New System.Drawing.Point() {Point1, New Point((CLng(PreMonth.Item(wkPreTime).Row.Item("date")) + 32) * Graph_Scale + Graph_Left + 1, Graph_Bottom - RunningTotal)}
 
-                objGrp.DrawLines(intImprovPen, wkPrePoint)
-                Point1 = New Point((CLng(PreMonth.Item(wkPreTime).Row.Item("date")) + 32) * Graph_Scale + Graph_Left + 1, Graph_Bottom - DataFlag)
+                objGrp.DrawLines(RunningTotalPen, wkPrePoint)
+                Point1 = New Point((CLng(PreMonth.Item(wkPreTime).Row.Item("date")) + 32) * Graph_Scale + Graph_Left + 1, Graph_Bottom - RunningTotal)
             Next
 
             ' 今月の分表示
-            DataFlag = 0
+            RunningTotal = 0
             Point1 = New Point(64 * Graph_Scale + Graph_Left + 1, Graph_Bottom)
             ' Only days up to today are plotted for this month.
             NowMonth.RowFilter = "date <= '" & Now().Day.ToString & "'"
             For wkNowTime = 0 To NowMonth.Count - 1
-                wkNowData = (CLng(NowMonth.Item(wkNowTime).Row.Item("receive")) + CLng(NowMonth.Item(wkNowTime).Row.Item("sent"))) \ intMax \ 1024
-                DataFlag = DataFlag + wkNowData
+                wkNowData = (CLng(NowMonth.Item(wkNowTime).Row.Item("receive")) + CLng(NowMonth.Item(wkNowTime).Row.Item("sent"))) \ intKBPerPixel \ 1024
+                RunningTotal = RunningTotal + wkNowData
                 DrawRect = New Rectangle((CLng(NowMonth.Item(wkNowTime).Row.Item("date")) + 64) * Graph_Scale + Graph_Left + 1, Graph_Bottom - wkNowData, Graph_Scale, wkNowData)
-                intSolidBrush = New SolidBrush(intSolidColor)
-                objGrp.FillRectangle(intSolidBrush, DrawRect)
-                objGrp.DrawRectangle(intSiz2Pen, DrawRect)
-                wkNowPoint = New System.Drawing.Point() {Point1, New Point((CLng(NowMonth.Item(wkNowTime).Row.Item("date")) + 64) * Graph_Scale + Graph_Left + 1, Graph_Bottom - DataFlag)}
+                FillBrush = New SolidBrush(SolidColor)
+                objGrp.FillRectangle(FillBrush, DrawRect)
+                objGrp.DrawRectangle(ThinPen, DrawRect)
+                wkNowPoint = New System.Drawing.Point() {Point1, New Point((CLng(NowMonth.Item(wkNowTime).Row.Item("date")) + 64) * Graph_Scale + Graph_Left + 1, Graph_Bottom - RunningTotal)}
 
-                objGrp.DrawLines(intImprovPen, wkNowPoint)
-                Point1 = New Point((CLng(NowMonth.Item(wkNowTime).Row.Item("date")) + 64) * Graph_Scale + Graph_Left + 1, Graph_Bottom - DataFlag)
+                objGrp.DrawLines(RunningTotalPen, wkNowPoint)
+                Point1 = New Point((CLng(NowMonth.Item(wkNowTime).Row.Item("date")) + 64) * Graph_Scale + Graph_Left + 1, Graph_Bottom - RunningTotal)
             Next
 
         Catch ex As Exception
@@ -423,9 +422,9 @@ Partial Public Class MainForm
         Finally
             objGrp.Dispose()
             gf.Dispose()
-            intSiz2Pen.Dispose()
-            intSiz3Pen.Dispose()
-            intImprovPen.Dispose()
+            ThinPen.Dispose()
+            ThickPen.Dispose()
+            RunningTotalPen.Dispose()
             GC.Collect()
         End Try
 
