@@ -276,7 +276,7 @@ Partial Public Class MainForm
 #End Region
 
 
-#Region "ImagifyClass"
+#Region "グラフサイズ"
 
     ''' <summary>
     ''' The graph is fitted to the working area, with margins that depend on resolution and

@@ -45,27 +45,27 @@ Partial Public Class MainForm
                 ' The stream is kept in the Shared fs, so the Finally block below closes it also when
                 ' a line fails to read.
                 fs = New FileStream(FileName, FileMode.OpenOrCreate, FileAccess.Read)
-                Dim sw As New StreamReader(fs, enc_jis)
+                Dim sr As New StreamReader(fs, enc_jis)
 
-                Dim urlStr(), strData As String
+                Dim fields(), strData As String
 
-                Do While sw.EndOfStream = False
-                    strData = sw.ReadLine
+                Do While sr.EndOfStream = False
+                    strData = sr.ReadLine
 
-                    urlStr = strData.Split(",")
+                    fields = strData.Split(",")
 
                     DbDataRow = DbData.NewRow
 
                     'データテーブルにデータを追加する
-                    DbDataRow.ItemArray = urlStr
+                    DbDataRow.ItemArray = fields
                     DbData.Rows.Add(DbDataRow)
 
                 Loop
                 fs.Close()
                 fs = Nothing
 
-                sw.Close()
-                sw = Nothing
+                sr.Close()
+                sr = Nothing
             End If
 
         Catch ex As Exception

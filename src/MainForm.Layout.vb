@@ -2,7 +2,6 @@ Imports System.Text
 Imports System.Threading
 Imports System.Xml
 Imports System.Security.Cryptography
-Imports PackeSta.InterOP
 
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
@@ -67,7 +66,7 @@ Partial Public Class MainForm
         Me.txt_PacketAlert2 = New System.Windows.Forms.TextBox
         Me.lbl_PacketAlert1 = New System.Windows.Forms.Label
         Me.chk_Alert = New System.Windows.Forms.CheckBox
-        Me.lbl_Interval_minute = New System.Windows.Forms.Label
+        Me.lbl_Interval_second = New System.Windows.Forms.Label
         Me.txt_PacketAlert1 = New System.Windows.Forms.TextBox
         Me.lbl_Interval = New System.Windows.Forms.Label
         Me.cmb_Plan = New System.Windows.Forms.ComboBox
@@ -406,14 +405,14 @@ Partial Public Class MainForm
         Me.txt_Interval.Size = New System.Drawing.Size(60, 17)
         Me.txt_Interval.TabIndex = 16
         '
-        'lbl_Interval_minute
+        'lbl_Interval_second
         '
-        Me.lbl_Interval_minute.Font = New System.Drawing.Font("Tahoma", FontSize, System.Drawing.FontStyle.Regular)
-        Me.lbl_Interval_minute.Location = New System.Drawing.Point(120, 30)
-        Me.lbl_Interval_minute.Name = "lbl_Interval_minute"
-        Me.lbl_Interval_minute.Size = New System.Drawing.Size(16, 9)
+        Me.lbl_Interval_second.Font = New System.Drawing.Font("Tahoma", FontSize, System.Drawing.FontStyle.Regular)
+        Me.lbl_Interval_second.Location = New System.Drawing.Point(120, 30)
+        Me.lbl_Interval_second.Name = "lbl_Interval_second"
+        Me.lbl_Interval_second.Size = New System.Drawing.Size(16, 9)
         ' The unit shown to the user for the save interval is seconds.
-        Me.lbl_Interval_minute.Text = "秒"
+        Me.lbl_Interval_second.Text = "秒"
         '
         'chk_Alert
         '
@@ -497,7 +496,7 @@ Partial Public Class MainForm
         Me.pnl_Config.Controls.Add(Me.txt_Interval)
         Me.pnl_Config.Controls.Add(Me.lbl_Interval)
         Me.pnl_Config.Controls.Add(Me.txt_PacketAlert1)
-        Me.pnl_Config.Controls.Add(Me.lbl_Interval_minute)
+        Me.pnl_Config.Controls.Add(Me.lbl_Interval_second)
         Me.pnl_Config.Controls.Add(Me.chk_Alert)
         Me.pnl_Config.Controls.Add(Me.lbl_PacketAlert1)
         Me.pnl_Config.Controls.Add(Me.txt_PacketAlert2)

@@ -350,7 +350,7 @@ Partial Public Class MainForm
 #Region "月額プラン調査"
     Private Sub Get_Plan()
         Dim sb As New System.Text.StringBuilder
-        Dim arrFirstStep() As String
+        Dim arrStep() As String
         Try
             ' Charges are reset to "0" first. The later "0" checks that show the flat-rate text
             ' depend on this starting value.
@@ -364,9 +364,9 @@ Partial Public Class MainForm
             plan_data.RowFilter = "id ='" & cmb_Plan.SelectedIndex.ToString & "'"
             If plan_data.Count > 0 Then
                 sb.Append(plan_data(0).Row("plan_name").ToString.Replace("W:", "【ウィルコム】").Replace("D:", "【ドコモ】").Replace("A:", "【au】").Replace("S:", "【ソフトバンク】").Replace("E:", "【イーモバイル】") & vbCrLf)
-                arrFirstStep = plan_data(0).Row("plan").ToString.Split(";")
-                Dim FirstSteptext As String
-                For Each FirstSteptext In arrFirstStep
+                arrStep = plan_data(0).Row("plan").ToString.Split(";")
+                Dim StepText As String
+                For Each StepText In arrStep
                     ' Each ";"-separated step is read as start-end:rate. For example, "0-1000:0.1"
                     ' gives "0", "1000" and "0.1". Any of the three parts may be empty, because
                     ' every group uses "*".
@@ -376,7 +376,7 @@ Partial Public Class MainForm
                         System.Text.RegularExpressions.RegexOptions.Compiled Or _
                         System.Text.RegularExpressions.RegexOptions.IgnoreCase _
                     )
-                    Dim mat As System.Text.RegularExpressions.Match = regK.Match(FirstSteptext)
+                    Dim mat As System.Text.RegularExpressions.Match = regK.Match(StepText)
                     While mat.Success
                         Get_Packet(mat.Groups(1).Value, mat.Groups(2).Value, mat.Groups(3).Value, sb)
                         mat = mat.NextMatch()

@@ -46,7 +46,7 @@ Partial Public Class MainForm
     Private WithEvents chk_Alert As System.Windows.Forms.CheckBox
     Private WithEvents chk_Hide As System.Windows.Forms.CheckBox
     Private WithEvents chk_Interface As System.Windows.Forms.CheckBox
-    Private WithEvents lbl_Interval_minute As System.Windows.Forms.Label
+    Private WithEvents lbl_Interval_second As System.Windows.Forms.Label
     Private WithEvents txt_PacketAlert1 As System.Windows.Forms.TextBox
     Private WithEvents lbl_Interval As System.Windows.Forms.Label
     Private WithEvents txt_Interval As System.Windows.Forms.TextBox
